@@ -1,0 +1,6 @@
+''' <summary>
+''' The image uses Uniform stretch, so its aspect ratio is kept.
+''' </summary>
+Public Class ImageExt
+
+End Class

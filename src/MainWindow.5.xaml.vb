@@ -1,0 +1,7 @@
+Imports System.Windows.Media.Animation
+Imports Microsoft.Windows.Controls.Ribbon
+
+Partial Public Class MainWindow
+    Inherits RibbonWindow
+
+End Class

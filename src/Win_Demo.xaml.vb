@@ -1,0 +1,11 @@
+Imports System.Windows
+
+Public Class Win_Demo
+
+    ''' <summary>
+    ''' Handles needs the XAML button to keep x:Name "Button1", or compiling fails.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+End Class
