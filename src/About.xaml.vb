@@ -1,6 +1,6 @@
 Imports System.Windows
 
-Public Class Win_Demo
+Public Class About
 
     ''' <summary>
     ''' Handles needs the XAML button to keep x:Name "Button1", or compiling fails.
