@@ -161,7 +161,7 @@ Public Class c_Plotter_NumericPlot
                     dp.FontSize = 14
                     dp.Padding = New Windows.Thickness(0)
                     dp.Margin = New Windows.Thickness(0)
-                    dp.FontWeight = FontWeights.ExtraBold
+                    dp.FontWeight = System.Windows.FontWeights.ExtraBold
                     dp.Foreground = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Colors.SteelBlue)
                     dp.Inlines.Add("Numeric Data")
                     d.Blocks.Add(dp)
@@ -171,7 +171,7 @@ Public Class c_Plotter_NumericPlot
                     dp1.FontSize = 10
                     dp1.Padding = New Windows.Thickness(0)
                     dp1.Margin = New Windows.Thickness(0)
-                    dp1.FontWeight = FontWeights.Normal
+                    dp1.FontWeight = System.Windows.FontWeights.Normal
                     dp1.Foreground = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Colors.Black)
                     dp1.Inlines.Add("Load individual series into plot manually.")
                     d.Blocks.Add(dp1)

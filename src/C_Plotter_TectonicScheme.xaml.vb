@@ -80,7 +80,7 @@ Public Class c_Plotter_TectonicScheme
                 MyTitle.FontSize = 14
                 MyTitle.Padding = New Thickness(0)
                 MyTitle.Margin = New Thickness(0)
-                MyTitle.FontWeight = FontWeights.ExtraBold
+                MyTitle.FontWeight = System.Windows.FontWeights.ExtraBold
                 MyTitle.Foreground = New SolidColorBrush(Colors.SteelBlue)
                 MyTitle.Inlines.Add("Structural Data")
                 MyLegend.Blocks.Add(MyTitle)
@@ -89,7 +89,7 @@ Public Class c_Plotter_TectonicScheme
                 MyBody.FontSize = 10
                 MyBody.Padding = New Thickness(0)
                 MyBody.Margin = New Thickness(0)
-                MyBody.FontWeight = FontWeights.Normal
+                MyBody.FontWeight = System.Windows.FontWeights.Normal
                 MyBody.Foreground = New SolidColorBrush(Colors.Black)
 
                 If Me.Measurements.Count = 1 Then

@@ -71,7 +71,7 @@ Partial Public Class c_Plotter_TimeSeries
                     par1.FontSize = 14
                     par1.Padding = New Thickness(0)
                     par1.Margin = New Thickness(0)
-                    par1.FontWeight = FontWeights.ExtraBold
+                    par1.FontWeight = System.Windows.FontWeights.ExtraBold
                     par1.Foreground = New SolidColorBrush(Colors.SteelBlue)
                     par1.Inlines.Add("Time Series")
                     myFlowDocument.Blocks.Add(par1)
@@ -79,7 +79,7 @@ Partial Public Class c_Plotter_TimeSeries
                     par2.FontSize = 10
                     par2.Padding = New Thickness(0)
                     par2.Margin = New Thickness(0)
-                    par2.FontWeight = FontWeights.Normal
+                    par2.FontWeight = System.Windows.FontWeights.Normal
                     par2.Foreground = New SolidColorBrush(Colors.Black)
 
                     ' | Print number of points
