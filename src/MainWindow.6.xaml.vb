@@ -29,7 +29,7 @@ Partial Public Class MainWindow
         Dim msgreplay As MessageBoxResult = MessageBox.Show("Can you really start a new project? All unsaved data of the current project will be lost.", "New Project", MessageBoxButton.YesNo, MessageBoxImage.Question)
         If msgreplay = MessageBoxResult.Yes Then
             ' The open documents show data of the old project, so they are closed first.
-            For Each doc As AvalonDock.DocumentContent In myDockPanel.Documents.ToList()
+            For Each doc As AvalonDock.DocumentContent In DocoumentArea.Items.OfType(Of AvalonDock.DocumentContent)().ToList()
                 doc.Close()
             Next
             ClosePloterTabs()
