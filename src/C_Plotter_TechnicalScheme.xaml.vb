@@ -1,9 +1,3 @@
-Imports System.Windows
-Imports System.Windows.Controls
-Imports System.Windows.Documents
-Imports System.Windows.Media
-Imports System.Windows.Shapes
-
 ''' <summary>
 ''' Draws the technical scheme of one well (well diameters, casings, piezometers with their filters
 ''' and groundwater levels) against depth on myCanvas. The depth and altitude axes are separate

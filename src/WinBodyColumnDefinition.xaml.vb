@@ -1,5 +1,3 @@
-Imports System.Windows
-
 ''' <summary>
 ''' Asks for a number of plot body columns (or rows, when the caller changes Title and lbl_Des).
 ''' The caller presets up_ColumnNumber and reads it back after the window closes.

@@ -1,6 +1,3 @@
-Imports System.Windows
-Imports System.Windows.Media
-
 ''' <summary>
 ''' The radial twin of WinLinearBackground. Grad is one brush changed in place by every handler.
 ''' The preview border and any caller reading Grad share that same instance, so callers should

@@ -1,5 +1,3 @@
-Imports System.Windows
-
 ''' <summary>
 ''' Asks for the number of columns and rows of the header grid. The caller presets and reads back
 ''' each combo's SelectedIndex, which is the count minus 1.
