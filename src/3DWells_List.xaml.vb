@@ -10,9 +10,9 @@ Public Class _3DWells_List
     ''' </summary>
     Public Sub Image_MouseUp() Handles myList.MouseDoubleClick
         Try
-            Dim selectedContorl As My3DApplication.WellDefinitionItem
+            Dim selectedContorl As my3DClass.WellDefinitionItem
             If Not IsNothing(myList.SelectedItem) Then
-                selectedContorl = DirectCast(myList.SelectedItem, My3DApplication.WellDefinitionItem)
+                selectedContorl = DirectCast(myList.SelectedItem, my3DClass.WellDefinitionItem)
 
                 If Not IsNothing(selectedContorl) Then
                     Dim sth As New _3DWells_Item
@@ -88,10 +88,10 @@ Public Class _3DWells_List
 
     Private Sub chck_Visibility_Unchecked(sender As Object, e As RoutedEventArgs)
         Try
-            Dim listitem As New List(Of My3DApplication.WellDefinitionItem)
+            Dim listitem As New List(Of my3DClass.WellDefinitionItem)
             ' Expects the source to be a List(Of WellDefinitionItem). If the source is unset,
             ' Count throws and the catch reports it.
-            listitem = DirectCast(myList.ItemsSource, List(Of My3DApplication.WellDefinitionItem))
+            listitem = DirectCast(myList.ItemsSource, List(Of my3DClass.WellDefinitionItem))
 
             For j = 0 To listitem.Count - 1
                 listitem.Item(j).IsVisibile = False
@@ -108,9 +108,9 @@ Public Class _3DWells_List
 
     Private Sub chck_Visibility_Checked(sender As Object, e As RoutedEventArgs)
         Try
-            Dim listitem As New List(Of My3DApplication.WellDefinitionItem)
+            Dim listitem As New List(Of my3DClass.WellDefinitionItem)
             ' Same source expectation as the unchecked handler.
-            listitem = DirectCast(myList.ItemsSource, List(Of My3DApplication.WellDefinitionItem))
+            listitem = DirectCast(myList.ItemsSource, List(Of my3DClass.WellDefinitionItem))
 
             For j = 0 To listitem.Count - 1
                 listitem.Item(j).IsVisibile = True

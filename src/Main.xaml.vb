@@ -4,63 +4,18 @@ Imports System.Windows
 Imports System.Windows.Media
 Imports Microsoft.Windows.Controls.Ribbon
 
-Partial Public Class Main
+Partial Public Class b
     Inherits RibbonWindow
-
-    Friend WithEvents _3DView As Main
-    Friend WithEvents myGrid As System.Windows.Controls.Grid
-    Friend WithEvents Ribbon As Microsoft.Windows.Controls.Ribbon.Ribbon
-    Friend WithEvents SaveImage As RibbonButton
-    Friend WithEvents RibbonButton1 As RibbonButton
-    Friend WithEvents rb_3DRefreshModel As RibbonButton
-    Friend WithEvents rb_CoordinateSystem_Visbile As RibbonMenuItem
-    Friend WithEvents rb_CoordineteSystem_Hidden As RibbonMenuItem
-    Friend WithEvents rb_FieldOfView_Visbile As RibbonMenuItem
-    Friend WithEvents rb_FieldOfView_Hidden As RibbonMenuItem
-    Friend WithEvents rb_CoordinatesLabelsColor As RibbonMenuItem
-    Friend WithEvents rb_3DVerticalScaling As RibbonButton
-    Friend WithEvents rb_3D_Grid As RibbonButton
-    Friend WithEvents rb_3DWellsDefinition As RibbonButton
-    Friend WithEvents rb_3DProfilesDefinition As RibbonButton
-    Friend WithEvents rb_LayerThickness_True As RibbonMenuItem
-    Friend WithEvents rb_LayerThickness_False As RibbonMenuItem
-    Friend WithEvents rb_LayerThickness_Definition As RibbonMenuItem
-    Friend WithEvents rb_WellsAs_Predefined As RibbonMenuItem
-    Friend WithEvents rb_WellsAs_Custom As RibbonMenuItem
-    Friend WithEvents rb_WellsAs_Geology As RibbonMenuItem
-    Friend WithEvents rb_WellsWidth As RibbonButton
-    Friend WithEvents rb_WellsLabel As RibbonMenuButton
-    Friend WithEvents rb_WellsLabel_Visible As RibbonMenuItem
-    Friend WithEvents rb_WellsLabel_Hidden As RibbonMenuItem
-    Friend WithEvents rb_WellsLabel_FontSize As RibbonMenuItem
-    Friend WithEvents rb_WellsLabel_FontColor As RibbonMenuItem
-    Friend WithEvents rb_WellsLabel_BackColor As RibbonMenuItem
-    Friend WithEvents rb_3DHatchScaling As RibbonButton
-    Friend WithEvents rb_ShowSections_AsGeology As RibbonMenuItem
-    Friend WithEvents rb_ShowSections_AsHeatmap As RibbonMenuItem
-    Friend WithEvents rb_2DConent As RibbonButton
-    Friend WithEvents rb_2DElement_Width As RibbonButton
-    Friend WithEvents rb_2DElement_Rotation As RibbonButton
-    Friend WithEvents rb_2DWell_Duplex_False As RibbonMenuItem
-    Friend WithEvents rb_2DWell_Duplex_True As RibbonMenuItem
-    Friend WithEvents rb_2DWell_Scalling_Width As RibbonMenuItem
-    Friend WithEvents rb_2DWell_Scalling_Heigth As RibbonMenuItem
-    Friend WithEvents rb_3D_AddImage As RibbonMenuItem
-    Friend WithEvents rb_3D_Images As RibbonMenuItem
-    Friend WithEvents rb_3D_AddSchape As RibbonMenuItem
-    Friend WithEvents rb_3D_Shapes As RibbonMenuItem
-    Friend WithEvents rb_3D_Lines As RibbonMenuItem
-    Friend WithEvents rb_3D_Polygons As RibbonMenuItem
-    Friend WithEvents rb_3D_AddGrid As RibbonMenuItem
-    Friend WithEvents rb_3D_Grids As RibbonMenuItem
-    Friend WithEvents scrl As System.Windows.Controls.Grid
-    Friend WithEvents my3D As HelixViewport3D
 
 #Region "3D View"
     Public Wells3DDefinition As New List(Of WellDefinitionItem)
     Public Wells3DLayerThickness As New List(Of WellLayerThicknessItem)
     Public Sections3DDefinition As New List(Of SectionDefinitionItem) 'Potrebne k postaveni modelu, dana pro jednotlive vrty
     Public Images3DDefinition As New List(Of Image3DItem)
+    ''' <summary>
+    ''' The import handlers append to these lists and the list dialogs bind to them directly, so
+    ''' each must be non-Nothing before any handler runs.
+    ''' </summary>
     Public Points3DDefinition As New List(Of myDataClass.GIS_3DPoint)
     Public Lines3DDefinition As New List(Of myDataClass.GIS_3DLines)
     Public Polygons3DDefinition As New List(Of myDataClass.GIS_3DPolygons)
@@ -71,6 +26,10 @@ Partial Public Class Main
 
 #Region "2D View"
     Public Wells2DDefinition As New List(Of myDataClass.Well2DSet)
+    ''' <summary>
+    ''' The 2D element handlers keep Well2DWidth above zero and both scaling factors non-zero. A
+    ''' negative scaling value is accepted.
+    ''' </summary>
     Public Well2DWidth As Decimal
     'Scalling Factors
     Public ScalingFactor_Width As Decimal = 1D

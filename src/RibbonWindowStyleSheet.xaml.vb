@@ -9,35 +9,8 @@ Imports System.Windows.Media.Media3D
 Imports Microsoft.Windows.Controls.Ribbon
 Imports myDataClass
 
-Partial Public Class RibbonWindowStyleSheet
+Partial Public Class b
     Inherits RibbonWindow
-
-    ''' <summary>
-    ''' The import handlers append to these lists and the list dialogs bind to them directly, so
-    ''' each must be non-Nothing before any handler runs.
-    ''' </summary>
-    Public Points3DDefinition As List(Of GIS_3DPoint)
-    Public Lines3DDefinition As List(Of GIS_3DLines)
-    Public Polygons3DDefinition As List(Of GIS_3DPolygons)
-    Public Grids3DDefinition As List(Of GIS_3DGrid)
-    Public Rotation As Integer
-    ''' <summary>
-    ''' The handlers below keep Well2DWidth above zero and both scaling factors non-zero. A negative
-    ''' scaling value is accepted.
-    ''' </summary>
-    Public Well2DWidth As Decimal
-    Public Wells2DDefinition As List(Of Well2DSet)
-    Public ScalingFactor_Width As Decimal
-    Public ScalingFactor_Heigth As Decimal
-    Public IsDuplex As Boolean
-
-    Friend WithEvents _3DView As RibbonWindowStyleSheet
-
-    Friend WithEvents myGrid As Global.System.Windows.Controls.Grid
-
-    Friend WithEvents scrl As Global.System.Windows.Controls.Grid
-
-    Friend WithEvents my3D As Global.HelixToolkit.Wpf.HelixViewport3D
 
 #Region "Ribbon Button Events 3D_MaPToXaML"
     Private Sub rb_3D_AddSchape_Click(sender As Object, e As RoutedEventArgs)

@@ -21,15 +21,6 @@ Partial Public Class b
 
 
 #Region "Wells"
-    Public Wells3DDefinition As List(Of WellDefinitionItem)
-    Public WellWidth As Decimal
-    Public WellsColor As System.Windows.Media.Color
-
-    Public WellsLabel_Visibility As Boolean
-
-    Public WellsLabel_FontColor As Color
-    Public WellsLabel_BackColor As Color
-    Public WellsLabel_FontSize As Integer
     Private Sub rb_WellsWidth_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim tmp_str As String
@@ -224,8 +215,6 @@ Partial Public Class b
 #End Region
 
 #Region "Layer Thickness"
-    Public Wells3DLayerThickness As List(Of WellLayerThicknessItem)
-    Public UseLayerThickness As Boolean
     Private Sub rb_LayerThickness_True_Click(sender As Object, e As System.Windows.RoutedEventArgs)
 
         UseLayerThickness = True
@@ -255,9 +244,6 @@ Partial Public Class b
 #End Region
 
 #Region "Profiles"
-    Public Sections3DDefinition As List(Of SectionDefinitionItem)
-    Public HatchScalingFactor As Decimal
-
     Private Sub rb_3DProfilesDefinition_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim w As New _3DProfiles_List
@@ -289,7 +275,6 @@ Partial Public Class b
 #End Region
 
 #Region "Vertical Scale"
-    Public VerticalScalingFactor As Decimal
     Private Sub rb_3DVerticalScaling_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim tmp_Sc As Decimal = VerticalScalingFactor
@@ -395,27 +380,6 @@ Partial Public Class b
 
 
 #Region "Grid Definiton"
-    Public IsGridVisible As Boolean
-    Public GridMainLines_Width As Decimal
-    Public GridMainLines_Color As Color
-    Public GridSecondLines_Width As Decimal
-    Public GridSecondLines_Color As Color
-    Public GridSecondLines_Step As Decimal
-
-    Public G_Xmax As Decimal
-    Public G_Xmin As Decimal
-    Public G_Ymax As Decimal
-    Public G_Ymin As Decimal
-    Public G_Zmax As Decimal
-    Public G_Zmin As Decimal
-    Public IsGridTop As Boolean
-    Public IsGridBottom As Boolean
-    Public IsGridLeft As Boolean
-    Public IsGridRigth As Boolean
-    Public IsGridFront As Boolean
-    Public IsGridBack As Boolean
-
-
     Private Sub rb_3D_Grid_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim w As New _3DGrid_Definition
@@ -553,10 +517,6 @@ Partial Public Class b
 #End Region
 
 #Region "Import Image"
-
-    Public Images3DDefinition As List(Of Image3DItem)
-    Public BoliRozsahy As Boolean
-
 
     Private Sub rb_3D_AddImage_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Try

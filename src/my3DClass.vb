@@ -14,8 +14,7 @@ Imports OxyPlot
 Imports OxyPlot.Wpf
 Imports WPFExtensions.Controls
 
-Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+Public Module my3DClass
 
 #Region "Classes"
     ''' <summary>
@@ -422,4 +421,4 @@ Partial Public Class MainWindow
 #End Region
 
 
-End Class
+End Module
