@@ -2,7 +2,7 @@ Imports System.Windows
 
 Public Class win_HeatMap_ImportData
 
-    Public dt As New Data.DataTable
+    Public dt As New System.Data.DataTable
 
     Public mydata As New List(Of myDataClass.HeatMapItem)
 

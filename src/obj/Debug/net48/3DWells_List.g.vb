@@ -11,7 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Microsoft.Windows.Controls
 Imports System
 Imports System.Diagnostics
 Imports System.Windows

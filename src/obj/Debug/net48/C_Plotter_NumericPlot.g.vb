@@ -11,8 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Microsoft.Windows.Controls
-Imports OxyPlot.Wpf
 Imports System
 Imports System.Diagnostics
 Imports System.Windows
@@ -36,7 +34,6 @@ Imports System.Windows.Navigation
 Imports System.Windows.Shapes
 Imports System.Windows.Shell
 Imports WellPlotter
-Imports WPFExtensions.Controls
 
 
 '''<summary>

@@ -11,8 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GMap.NET.WindowsPresentation
-Imports Microsoft.Windows.Controls
 Imports System
 Imports System.Diagnostics
 Imports System.Windows
@@ -35,7 +33,6 @@ Imports System.Windows.Media.TextFormatting
 Imports System.Windows.Navigation
 Imports System.Windows.Shapes
 Imports System.Windows.Shell
-Imports WPFExtensions.Controls
 
 
 '''<summary>

@@ -11,8 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Microsoft.Windows.Controls
-Imports OxyPlot.Wpf
 Imports System
 Imports System.Diagnostics
 Imports System.Windows

@@ -34,7 +34,6 @@ Imports System.Windows.Navigation
 Imports System.Windows.Shapes
 Imports System.Windows.Shell
 Imports WellPlotter
-Imports WPFExtensions.Controls
 
 
 '''<summary>

@@ -11,7 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports OxyPlot.Wpf
 Imports System
 Imports System.Diagnostics
 Imports System.Windows
@@ -34,7 +33,6 @@ Imports System.Windows.Media.TextFormatting
 Imports System.Windows.Navigation
 Imports System.Windows.Shapes
 Imports System.Windows.Shell
-Imports WellPlotter
 
 
 '''<summary>

@@ -11,7 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports OxyPlot.Wpf
 Imports System
 Imports System.Diagnostics
 Imports System.Windows

@@ -11,10 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GMap.NET.WindowsPresentation
-Imports Microsoft.Windows.Controls.Primitives
-Imports Microsoft.Windows.Controls.Ribbon
-Imports OxyPlot.Wpf
 Imports System
 Imports System.Diagnostics
 Imports System.Windows
@@ -37,9 +33,6 @@ Imports System.Windows.Media.TextFormatting
 Imports System.Windows.Navigation
 Imports System.Windows.Shapes
 Imports System.Windows.Shell
-Imports WellPlotter
-Imports WPFExtensions.Controls
-Imports WPFExtensions.Controls.Transitionals
 
 
 '''<summary>

@@ -11,8 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GMap.NET.WindowsPresentation
-Imports Microsoft.Windows.Controls
 Imports System
 Imports System.Diagnostics
 Imports System.Windows
