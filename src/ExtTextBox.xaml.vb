@@ -61,8 +61,8 @@ Public Class ExtTextBox
             d.lbl_Column.Content = "Column Span"
             d.cb_Row.ItemsSource = myrow
             d.cb_Column.ItemsSource = mycolumn
-            d.cb_Row.SelectedIndex = System.Windows.Controls.Grid.GetRowSpan(Me)
-            d.cb_Column.SelectedIndex = System.Windows.Controls.Grid.GetColumnSpan(Me)
+            d.cb_Row.SelectedIndex = System.Windows.Controls.Grid.GetRowSpan(Me) - 1
+            d.cb_Column.SelectedIndex = System.Windows.Controls.Grid.GetColumnSpan(Me) - 1
             d.ShowDialog()
             If d.IsApply = True Then
                 ' Spans start at one, so the index is shifted: index 2 gives a span of 3.

@@ -1917,7 +1917,7 @@ Public Class c_2D_Section
             ' One value sets a uniform border on all four sides. A failed parse gives 0.
             Decimal.TryParse(InputBox("Type border width value.", "Border Width", BorderThickness.Left), S_Width)
 
-            If S_Width >= 0 And S_Width <> Margin.Left Then
+            If S_Width >= 0 And S_Width <> BorderThickness.Left Then
 
                 BorderThickness = New Thickness(S_Width)
 
