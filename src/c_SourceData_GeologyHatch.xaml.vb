@@ -30,14 +30,14 @@ Public Class c_SourceData_GeologyHatch
                     Dim cForeColor As System.Windows.Media.Color = System.Windows.Media.ColorConverter.ConvertFromString(Geology.ForegroundColor)
                     Dim cBackColor As System.Windows.Media.Color = System.Windows.Media.ColorConverter.ConvertFromString(Geology.BackgroundColor)
 
-                    Dim bmp As Drawing.Bitmap, R As Integer, C As Integer
-                    Dim b1 As Drawing.Color, c_ForeColor As Drawing.Color, c_BackColor As Drawing.Color
-                    bmp = New Drawing.Bitmap(My.Application.Info.DirectoryPath & "\Hatch\Hsch\" & Geology.HatchStyle)
+                    Dim bmp As System.Drawing.Bitmap, R As Integer, C As Integer
+                    Dim b1 As System.Drawing.Color, c_ForeColor As System.Drawing.Color, c_BackColor As System.Drawing.Color
+                    bmp = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath & "\Hatch\Hsch\" & Geology.HatchStyle)
 
-                    c_ForeColor = New Drawing.Color
-                    c_ForeColor = Drawing.Color.FromArgb(cForeColor.A, cForeColor.R, cForeColor.G, cForeColor.B)
-                    c_BackColor = New Drawing.Color
-                    c_BackColor = Drawing.Color.FromArgb(cBackColor.A, cBackColor.R, cBackColor.G, cBackColor.B)
+                    c_ForeColor = New System.Drawing.Color
+                    c_ForeColor = System.Drawing.Color.FromArgb(cForeColor.A, cForeColor.R, cForeColor.G, cForeColor.B)
+                    c_BackColor = New System.Drawing.Color
+                    c_BackColor = System.Drawing.Color.FromArgb(cBackColor.A, cBackColor.R, cBackColor.G, cBackColor.B)
                     For R = 0 To bmp.Width - 1
                         For C = 0 To bmp.Height - 1
                             b1 = bmp.GetPixel(R, C)

@@ -610,9 +610,9 @@ Public Class c_Plotter_Text
         Try
             Dim winFont As New System.Windows.Forms.FontDialog
             If Me.lbFonBold = True Then
-                winFont.Font = New System.Drawing.Font(Me.lbFontStyle.ToString, Me.lbFontSize, Drawing.FontStyle.Bold, Drawing.GraphicsUnit.Point)
+                winFont.Font = New System.Drawing.Font(Me.lbFontStyle.ToString, Me.lbFontSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point)
             Else
-                winFont.Font = New System.Drawing.Font(Me.lbFontStyle.ToString, Me.lbFontSize, Drawing.FontStyle.Regular, Drawing.GraphicsUnit.Point)
+                winFont.Font = New System.Drawing.Font(Me.lbFontStyle.ToString, Me.lbFontSize, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
             End If
             If winFont.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.lbFontStyle = New System.Windows.Media.FontFamily(winFont.Font.FontFamily.ToString)

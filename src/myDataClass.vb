@@ -331,7 +331,7 @@ Public Class myDataClass
             End Set
         End Property
 
-        Sub New(ByVal WellID As String, ByVal GroupID As String, ByVal _From As Decimal, ByVal _To As Decimal, ByVal GeoID As String, ByVal Name As String, ByVal Description As String, ByVal Comment As String)
+        Sub New(ByVal WellID As String, ByVal GroupID As String, ByVal _From As Decimal, ByVal _To As Decimal, Optional ByVal GeoID As String = Nothing, Optional ByVal Name As String = Nothing, Optional ByVal Description As String = Nothing, Optional ByVal Comment As String = Nothing)
             m_ID = System.Guid.NewGuid.ToString
             ' A Nothing WellID stops construction here. GroupID, depths and text fields stay
             ' unset, but the colour and hatch field defaults still apply.
@@ -2101,7 +2101,7 @@ Public Class myDataClass
     Public Class SeriesColors
 
         Public m_Color(14) As Color
-        Default Public ReadOnly Property GetColor(ByVal ID As Integer) As Color
+        Default Public ReadOnly Property Item(ByVal ID As Integer) As Color
             Get
                 Dim myColor As Color
                 ' IDs 0 to 14 map to a fixed list of ARGB strings, so the first fifteen series
