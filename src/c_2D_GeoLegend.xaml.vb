@@ -37,7 +37,7 @@ Public Class c_2D_GeoLegend
                             Dim myLevel As myDataClass.SchemeSegment = myControl.SelectedSection(j).SectionSegments(k)
                             ' This is a staging item. Only GeoID, name, description and hatch
                             ' settings are taken from it below.
-                            c.Add(New myDataClass.GeologicalScheme_Item("ff", "ff", 0, 0, myLevel.GeoID, myLevel.GeoName, myLevel.GeoDescription, Nothing))
+                            c.Add(New myDataClass.GeologicalScheme_Item("ff", "ff", 0, 0, myLevel.GeoID, myLevel.GeoName, myLevel.GeoDescription))
                             c(c.Count - 1).HatchFile = myLevel.HatchFile
                             c(c.Count - 1).HatchRotation = myLevel.HatchRotation
                             c(c.Count - 1).HatchStyle = myLevel.HatchImage
@@ -62,7 +62,7 @@ Public Class c_2D_GeoLegend
                             If myID(i) = c(j).GeoID Then
                                 ' The item width goes into each entry here, so changing myItemSize
                                 ' only shows after a rebuild.
-                                items.Add(New myDataClass.GeologicalScheme_Item("ff", "ff", myItemSize, 0, c(j).GeoID, c(j).Name, c(j).Description, Nothing))
+                                items.Add(New myDataClass.GeologicalScheme_Item("ff", "ff", myItemSize, 0, c(j).GeoID, c(j).Name, c(j).Description))
                                 items(items.Count - 1).HatchFile = c(j).HatchFile
                                 items(items.Count - 1).HatchRotation = c(j).HatchRotation
                                 items(items.Count - 1).HatchStyle = c(j).HatchStyle
