@@ -151,7 +151,7 @@ Public Class c_SectionEdit
                 Dim newGeo As New c_SourceData_GeologyHatch
                 ' A new item carries only the hatch style, so the hatch control gets its own
                 ' object rather than the scheme item.
-                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0)
+                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0, Nothing, Nothing, Nothing, Nothing)
                 newGeo.Geology.BackgroundColor = GeologySchemeList_From(i).BackgroundColor
                 newGeo.Geology.ForegroundColor = GeologySchemeList_From(i).ForegroundColor
                 newGeo.Geology.HatchFile = GeologySchemeList_From(i).HatchFile
@@ -172,7 +172,7 @@ Public Class c_SectionEdit
             WellToCanvas.Children.Clear()
             For i = 0 To GeologySchemeList_To.Count - 1
                 Dim newGeo As New c_SourceData_GeologyHatch
-                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0)
+                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0, Nothing, Nothing, Nothing, Nothing)
                 newGeo.Geology.BackgroundColor = GeologySchemeList_To(i).BackgroundColor
                 newGeo.Geology.ForegroundColor = GeologySchemeList_To(i).ForegroundColor
                 newGeo.Geology.HatchFile = GeologySchemeList_To(i).HatchFile
@@ -220,7 +220,7 @@ Public Class c_SectionEdit
 
                             NewSegPoligon.Fill = imageBrush
                         Else
-                            Dim newBackColor As Drawing.Color
+                            Dim newBackColor As System.Drawing.Color
 
                             Dim tmpForeColor As Object = ColorConverter.ConvertFromString(Scheme.SectionSegments(i).HatchForeground)
                             ' Anything that does not convert to a Color becomes the default Color
@@ -230,13 +230,13 @@ Public Class c_SectionEdit
                             Dim tmpBackColor As Object = ColorConverter.ConvertFromString(Scheme.SectionSegments(i).HatchBackground)
                             Dim backColor As Color = If(TypeOf tmpBackColor Is Color, DirectCast(tmpBackColor, Color), Nothing)
 
-                            Dim FillImageNew As New Drawing.Bitmap(My.Application.Info.DirectoryPath + "\Hatch\Hsch\" + Scheme.SectionSegments(i).HatchImage)
+                            Dim FillImageNew As New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\Hatch\Hsch\" + Scheme.SectionSegments(i).HatchImage)
 
-                            Dim TmpColor As Drawing.Color
-                            Dim pixelColor As New Drawing.Color
-                            pixelColor = Drawing.Color.FromArgb(foreColor.A, foreColor.R, foreColor.G, foreColor.B)
-                            newBackColor = New Drawing.Color
-                            newBackColor = Drawing.Color.FromArgb(backColor.A, backColor.R, backColor.G, backColor.B)
+                            Dim TmpColor As System.Drawing.Color
+                            Dim pixelColor As New System.Drawing.Color
+                            pixelColor = System.Drawing.Color.FromArgb(foreColor.A, foreColor.R, foreColor.G, foreColor.B)
+                            newBackColor = New System.Drawing.Color
+                            newBackColor = System.Drawing.Color.FromArgb(backColor.A, backColor.R, backColor.G, backColor.B)
                             For x = 0 To FillImageNew.Width - 1
                                 For y = 0 To FillImageNew.Height - 1
                                     TmpColor = FillImageNew.GetPixel(x, y)
@@ -314,7 +314,7 @@ Public Class c_SectionEdit
 
                             NewSegPoligon.Fill = imageBrush
                         Else
-                            Dim newBackColor As Drawing.Color
+                            Dim newBackColor As System.Drawing.Color
 
                             Dim tmpForeColor As Object = ColorConverter.ConvertFromString(Scheme.SectionSegments(i).HatchForeground)
                             Dim foreColor As Color = If(TypeOf tmpForeColor Is Color, DirectCast(tmpForeColor, Color), Nothing)
@@ -322,13 +322,13 @@ Public Class c_SectionEdit
                             Dim tmpBackColor As Object = ColorConverter.ConvertFromString(Scheme.SectionSegments(i).HatchBackground)
                             Dim backColor As Color = If(TypeOf tmpBackColor Is Color, DirectCast(tmpBackColor, Color), Nothing)
 
-                            Dim FillImageNew As New Drawing.Bitmap(My.Application.Info.DirectoryPath + "\Hatch\Hsch\" + Scheme.SectionSegments(i).HatchImage)
+                            Dim FillImageNew As New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\Hatch\Hsch\" + Scheme.SectionSegments(i).HatchImage)
 
-                            Dim TmpColor As Drawing.Color
-                            Dim pixelColor As New Drawing.Color
-                            pixelColor = Drawing.Color.FromArgb(foreColor.A, foreColor.R, foreColor.G, foreColor.B)
-                            newBackColor = New Drawing.Color
-                            newBackColor = Drawing.Color.FromArgb(backColor.A, backColor.R, backColor.G, backColor.B)
+                            Dim TmpColor As System.Drawing.Color
+                            Dim pixelColor As New System.Drawing.Color
+                            pixelColor = System.Drawing.Color.FromArgb(foreColor.A, foreColor.R, foreColor.G, foreColor.B)
+                            newBackColor = New System.Drawing.Color
+                            newBackColor = System.Drawing.Color.FromArgb(backColor.A, backColor.R, backColor.G, backColor.B)
                             For x = 0 To FillImageNew.Width - 1
                                 For y = 0 To FillImageNew.Height - 1
                                     TmpColor = FillImageNew.GetPixel(x, y)
@@ -435,7 +435,7 @@ Public Class c_SectionEdit
                 Dim bytes() As Byte = Convert.FromBase64String(Scheme.HeatMapImage)
                 Dim ms As New IO.MemoryStream(bytes, 0, bytes.Length)
                 ms.Write(bytes, 0, bytes.Length)
-                Dim MemData As Drawing.Bitmap = Drawing.Image.FromStream(ms, True)
+                Dim MemData As System.Drawing.Bitmap = System.Drawing.Image.FromStream(ms, True)
 
                 Dim bitSrc As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(MemData.GetHbitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
                 Img_HeatMap.Source = bitSrc
@@ -524,7 +524,7 @@ Public Class c_SectionEdit
             Dialog.txt_GeoID.Text = "ID"
             Dialog.txt_GeoName.Text = "Name"
             Dialog.txt_GeoDescription.Text = "Description"
-            Dialog.myHatch.Geology = New GeologicalScheme_Item("DD", "DD", 0, 0)
+            Dialog.myHatch.Geology = New GeologicalScheme_Item("DD", "DD", 0, 0, Nothing, Nothing, Nothing, Nothing)
             Dialog.myHatch.Geology.BackgroundColor = Colors.White.ToString()
             Dialog.myHatch.Geology.ForegroundColor = Colors.Black.ToString
             Dialog.myHatch.Geology.HatchFile = Nothing
