@@ -151,7 +151,7 @@ Public Class c_SectionEdit
                 Dim newGeo As New c_SourceData_GeologyHatch
                 ' A new item carries only the hatch style, so the hatch control gets its own
                 ' object rather than the scheme item.
-                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0, Nothing, Nothing, Nothing, Nothing)
+                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0)
                 newGeo.Geology.BackgroundColor = GeologySchemeList_From(i).BackgroundColor
                 newGeo.Geology.ForegroundColor = GeologySchemeList_From(i).ForegroundColor
                 newGeo.Geology.HatchFile = GeologySchemeList_From(i).HatchFile
@@ -172,7 +172,7 @@ Public Class c_SectionEdit
             WellToCanvas.Children.Clear()
             For i = 0 To GeologySchemeList_To.Count - 1
                 Dim newGeo As New c_SourceData_GeologyHatch
-                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0, Nothing, Nothing, Nothing, Nothing)
+                newGeo.Geology = New GeologicalScheme_Item("LL", "LL", 0, 0)
                 newGeo.Geology.BackgroundColor = GeologySchemeList_To(i).BackgroundColor
                 newGeo.Geology.ForegroundColor = GeologySchemeList_To(i).ForegroundColor
                 newGeo.Geology.HatchFile = GeologySchemeList_To(i).HatchFile
@@ -524,7 +524,7 @@ Public Class c_SectionEdit
             Dialog.txt_GeoID.Text = "ID"
             Dialog.txt_GeoName.Text = "Name"
             Dialog.txt_GeoDescription.Text = "Description"
-            Dialog.myHatch.Geology = New GeologicalScheme_Item("DD", "DD", 0, 0, Nothing, Nothing, Nothing, Nothing)
+            Dialog.myHatch.Geology = New GeologicalScheme_Item("DD", "DD", 0, 0)
             Dialog.myHatch.Geology.BackgroundColor = Colors.White.ToString()
             Dialog.myHatch.Geology.ForegroundColor = Colors.Black.ToString
             Dialog.myHatch.Geology.HatchFile = Nothing
