@@ -73,6 +73,13 @@ Partial Public Class win_GeologicalScheme_EditVisual_Mustiple
             Me.m_SchemeID = SchemeID
             Me.m_Name = Name
         End Sub
+
+        ''' <summary>
+        ''' The check list shows each item by its text.
+        ''' </summary>
+        Public Overrides Function ToString() As String
+            Return Me.m_Name
+        End Function
     End Class
 
 End Class

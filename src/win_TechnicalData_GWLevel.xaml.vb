@@ -18,13 +18,13 @@ Public Class win_TechnicalData_GWLevel
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
-        ' The caller converts the depth with CDec and reads the selected symbol, so both must be
-        ' set before isApply.
-        If IsNumeric(txt_Depth.Text) And cb_Image.SelectedIndex > -1 Then
+        ' The caller converts the depth with CDec, so it must be numeric before isApply is set. A
+        ' symbol is always selected, the first one by default.
+        If IsNumeric(txt_Depth.Text) Then
             isApply = True
             Me.Close()
         Else
-            MessageBox.Show("Set value of depth and groundwater level symbol.", "Error", MessageBoxButton.OK, MessageBoxImage.Warning)
+            MessageBox.Show("Set value of depth.", "Error", MessageBoxButton.OK, MessageBoxImage.Warning)
         End If
     End Sub
 
