@@ -38,6 +38,10 @@ Namespace Microsoft.Windows.Controls.Ribbon
         Inherits System.Windows.Controls.Ribbon.RibbonSplitButton
     End Class
 
+    Public Class RibbonApplicationMenu
+        Inherits System.Windows.Controls.Ribbon.RibbonApplicationMenu
+    End Class
+
     Public Class RibbonApplicationMenuItem
         Inherits System.Windows.Controls.Ribbon.RibbonApplicationMenuItem
     End Class
