@@ -25,17 +25,24 @@ Partial Public Class MainWindow
         my2DSectionList.NacitajSekcie()
     End Sub
 
+    ''' <summary>
+    ''' The open documents show data of the old project, so they are closed and the contextual tabs
+    ''' hidden before another project's lists are filled.
+    ''' </summary>
+    Private Sub CloseProjectDocuments()
+        For Each doc As AvalonDock.DocumentContent In DocoumentArea.Items.OfType(Of AvalonDock.DocumentContent)().ToList()
+            doc.Close()
+        Next
+        ClosePloterTabs()
+        Close2DPloterTabs()
+        myActiveSectionEditor = Nothing
+        Me.Ribbon.ContextualTabGroups(1).Visibility = Windows.Visibility.Collapsed
+    End Sub
+
     Private Sub rb_Project_New_Click(sender As Object, e As RoutedEventArgs)
         Dim msgreplay As MessageBoxResult = MessageBox.Show("Can you really start a new project? All unsaved data of the current project will be lost.", "New Project", MessageBoxButton.YesNo, MessageBoxImage.Question)
         If msgreplay = MessageBoxResult.Yes Then
-            ' The open documents show data of the old project, so they are closed first.
-            For Each doc As AvalonDock.DocumentContent In DocoumentArea.Items.OfType(Of AvalonDock.DocumentContent)().ToList()
-                doc.Close()
-            Next
-            ClosePloterTabs()
-            Close2DPloterTabs()
-            myActiveSectionEditor = Nothing
-            Me.Ribbon.ContextualTabGroups(1).Visibility = Windows.Visibility.Collapsed
+            CloseProjectDocuments()
             For Each dataList As IList In ProjectLists()
                 dataList.Clear()
             Next
@@ -59,6 +66,7 @@ Partial Public Class MainWindow
                     Dim formatter As New BinaryFormatter
                     loadedLists = CType(formatter.Deserialize(stm), IList())
                 End Using
+                CloseProjectDocuments()
                 Dim dataLists As IList() = ProjectLists()
                 For i As Integer = 0 To dataLists.Length - 1
                     dataLists(i).Clear()

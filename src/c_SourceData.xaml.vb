@@ -19,6 +19,7 @@ Partial Public Class c_SourceData
     ''' no list is reloaded. Any other value shows all sections and reloads each list for that well.
     ''' </summary>
     Public Sub LoadData(ByVal WellID As String)
+        FirstLoad = False
         Try
             If WellID.ToString = "" Then
                 lbl_Well.Content = ""

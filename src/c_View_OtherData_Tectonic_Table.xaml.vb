@@ -106,6 +106,7 @@ Public Class c_View_OtherData_Tectonic_Table
                 End If
             Next
             Me.myList.ItemsSource = myList
+            Me.myTectonogram.DataList.Clear()
             Me.myTectonogram.DataList.AddRange(myList)
             Me.myTectonogram.PlotTectonogram()
         Catch ex As Exception

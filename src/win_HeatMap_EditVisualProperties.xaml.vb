@@ -161,27 +161,20 @@ Partial Public Class win_HeatMap_EditVisualProperties
 
     ''' <summary>
     ''' Draws CoreData inside the ranges as a Base64 BMP, the form c_Plotter_HeatMap and
-    ''' c_Plot_HeatMap decode. The columns are the distinct Y values from YMin (left) to YMax and
-    ''' the rows the distinct depths from DepthMin (top) to DepthMax, so a regular grid of
-    ''' measurements gives one pixel per measurement; cells without a measurement stay white.
-    ''' Returns Nothing when no measurement lies inside the ranges.
+    ''' c_Plot_HeatMap decode. They stretch the image over YMin (left) to YMax and DepthMin (top)
+    ''' to DepthMax, so each value is put at the pixel of its place within those ranges. Each axis
+    ''' has enough pixels for its two closest values to fall apart (a regular grid of measurements
+    ''' that spans the range gives one pixel per measurement); cells without a measurement stay
+    ''' white. Returns Nothing when no measurement lies inside the ranges.
     ''' </summary>
     Private Function CreateHeatMapImage() As String
         Dim Items As List(Of myDataClass.HeatMapItem) = HeatMap.CoreData.Where(Function(x) x.Depth >= HeatMap.DepthMin And x.Depth <= HeatMap.DepthMax And x.Y >= HeatMap.YMin And x.Y <= HeatMap.YMax).ToList
         If Items.Count = 0 Then Return Nothing
 
-        Dim Ys As List(Of Decimal) = Items.Select(Function(x) x.Y).Distinct.OrderBy(Function(x) x).ToList
-        Dim Depths As List(Of Decimal) = Items.Select(Function(x) x.Depth).Distinct.OrderBy(Function(x) x).ToList
-        Dim Columns As New Dictionary(Of Decimal, Integer)
-        For i = 0 To Ys.Count - 1
-            Columns.Add(Ys(i), i)
-        Next
-        Dim Rows As New Dictionary(Of Decimal, Integer)
-        For i = 0 To Depths.Count - 1
-            Rows.Add(Depths(i), i)
-        Next
+        Dim Columns As Integer = PixelCount(Items.Select(Function(x) x.Y), HeatMap.YMin, HeatMap.YMax)
+        Dim Rows As Integer = PixelCount(Items.Select(Function(x) x.Depth), HeatMap.DepthMin, HeatMap.DepthMax)
 
-        Dim bmp As New System.Drawing.Bitmap(Ys.Count, Depths.Count)
+        Dim bmp As New System.Drawing.Bitmap(Columns, Rows)
         Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
         gr.Clear(System.Drawing.Color.White)
         gr.Dispose()
@@ -197,7 +190,7 @@ Partial Public Class win_HeatMap_EditVisualProperties
             Dim f As Double = pos - k
             Dim c1 As Color = Plot_ColorPalete(k)
             Dim c2 As Color = Plot_ColorPalete(k + 1)
-            bmp.SetPixel(Columns(itm.Y), Rows(itm.Depth), System.Drawing.Color.FromArgb(CInt(c1.A + (CInt(c2.A) - c1.A) * f),
+            bmp.SetPixel(PixelIndex(itm.Y, HeatMap.YMin, HeatMap.YMax, Columns), PixelIndex(itm.Depth, HeatMap.DepthMin, HeatMap.DepthMax, Rows), System.Drawing.Color.FromArgb(CInt(c1.A + (CInt(c2.A) - c1.A) * f),
                                                                                         CInt(c1.R + (CInt(c2.R) - c1.R) * f),
                                                                                         CInt(c1.G + (CInt(c2.G) - c1.G) * f),
                                                                                         CInt(c1.B + (CInt(c2.B) - c1.B) * f)))
@@ -206,6 +199,26 @@ Partial Public Class win_HeatMap_EditVisualProperties
         Dim MemStream As New MemoryStream()
         bmp.Save(MemStream, System.Drawing.Imaging.ImageFormat.Bmp)
         Return Convert.ToBase64String(MemStream.ToArray())
+    End Function
+
+    ''' <summary>
+    ''' The pixels along an axis from min to max: one more than the range holds of the smallest gap
+    ''' between two neighbouring values, at most 4000.
+    ''' </summary>
+    Private Function PixelCount(ByVal Values As IEnumerable(Of Decimal), ByVal min As Decimal, ByVal max As Decimal) As Integer
+        Dim Sorted As List(Of Decimal) = Values.Distinct.OrderBy(Function(x) x).ToList
+        Dim minGap As Decimal = max - min
+        For i = 1 To Sorted.Count - 1
+            minGap = Math.Min(minGap, Sorted(i) - Sorted(i - 1))
+        Next
+        Return CInt(Math.Min(4000, Math.Ceiling((max - min) / minGap) + 1))
+    End Function
+
+    ''' <summary>
+    ''' The pixel, of count pixels stretched over min to max, that holds value.
+    ''' </summary>
+    Private Function PixelIndex(ByVal value As Decimal, ByVal min As Decimal, ByVal max As Decimal, ByVal count As Integer) As Integer
+        Return Math.Min(count - 1, CInt(Math.Floor((value - min) / (max - min) * count)))
     End Function
 
 End Class
