@@ -113,8 +113,8 @@ Public Class WinChartAddRangeSumData
     End Sub
 
     ''' <summary>
-    ''' Runs only from NacitajPolozky: cb_WellItem has no SelectionChanged handler, so choosing
-    ''' another data set by hand keeps the old palette.
+    ''' Runs from NacitajPolozky and whenever another data set is chosen, so the palette has one
+    ''' colour for each data column of the chosen set.
     ''' </summary>
     Private Sub cb_WellItem_SelectionChanged()
         Try

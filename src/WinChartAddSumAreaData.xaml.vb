@@ -113,8 +113,8 @@ Public Class WinChartAddSumAreaData
     End Sub
 
     ''' <summary>
-    ''' Runs only from NacitajPolozky: cb_WellItem has no SelectionChanged handler, so picking
-    ''' another data set by hand leaves the old palette in place.
+    ''' Runs from NacitajPolozky and whenever another data set is picked, so the palette has one
+    ''' colour for each data column of the chosen set.
     ''' </summary>
     Private Sub cb_WellItem_SelectionChanged()
         Try

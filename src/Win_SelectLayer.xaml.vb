@@ -8,7 +8,7 @@ Imports System.Windows.Controls
 Partial Public Class Win_SelectLayer
     Inherits Window
 
-    Public isApply As Boolean = True
+    Public isApply As Boolean = False
     Sub New()
         InitializeComponent()
     End Sub

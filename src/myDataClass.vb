@@ -2186,6 +2186,11 @@ Public Class myDataClass
             m_Name = Name
         End Sub
 
+        ' Lists and combos without a DisplayMemberPath show the name.
+        Public Overrides Function ToString() As String
+            Return m_Name
+        End Function
+
     End Class
 
 #Region "GeoSection"
