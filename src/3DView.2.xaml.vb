@@ -384,17 +384,7 @@ Partial Public Class b
             my3D.Children.Add(sceneVisual)
 
             If FirstLoad = True Then
-                ' The first view looks down on the whole model from the front left, close enough
-                ' for the model to fill the 45 degree field of view.
-                Dim bounds As Rect3D = scene.Bounds
-                If bounds.IsEmpty = False Then
-                    Dim center As New Point3D(bounds.X + bounds.SizeX / 2, bounds.Y + bounds.SizeY / 2, bounds.Z + bounds.SizeZ / 2)
-                    Dim radius As Double = Math.Sqrt(bounds.SizeX ^ 2 + bounds.SizeY ^ 2 + bounds.SizeZ ^ 2) / 2
-                    Dim look As New Vector3D(1, 1, -1)
-                    look.Normalize()
-                    look = look * Math.Max(radius, 1) / Math.Sin(Math.PI / 8)
-                    my3D.Camera = New PerspectiveCamera(center - look, look, New Vector3D(0, 0, 1), 45)
-                End If
+                my3D.ZoomExtents()
                 FirstLoad = False
             End If
 

@@ -303,6 +303,10 @@ Partial Public Class b
         RedrawModel()
 
     End Sub
+
+    Private Sub rb_3DResetCamera_Click(sender As Object, e As System.Windows.RoutedEventArgs)
+        my3D.ZoomExtents()
+    End Sub
 #End Region
 
 

@@ -24,6 +24,25 @@ Namespace HelixToolkit.Wpf
         ''' <summary>Brush of the coordinate-system labels.</summary>
         Public Property CoordinateSystemLabelForeground As Brush = Brushes.Black
 
+        ''' <summary>
+        ''' Points the camera at the bounds of all children: it looks down on them from the front
+        ''' left, close enough for them to fill the 45 degree field of view. Does nothing while the
+        ''' children have no extent.
+        ''' </summary>
+        Public Sub ZoomExtents()
+            Dim bounds As Rect3D = Rect3D.Empty
+            For Each child As Visual3D In Children
+                bounds.Union(VisualTreeHelper.GetDescendantBounds(child))
+            Next
+            If bounds.IsEmpty Then Return
+            Dim center As New Point3D(bounds.X + bounds.SizeX / 2, bounds.Y + bounds.SizeY / 2, bounds.Z + bounds.SizeZ / 2)
+            Dim radius As Double = Math.Sqrt(bounds.SizeX ^ 2 + bounds.SizeY ^ 2 + bounds.SizeZ ^ 2) / 2
+            Dim look As New Vector3D(1, 1, -1)
+            look.Normalize()
+            look = look * Math.Max(radius, 1) / Math.Sin(Math.PI / 8)
+            Camera = New PerspectiveCamera(center - look, look, New Vector3D(0, 0, 1), 45)
+        End Sub
+
     End Class
 
     ''' <summary>A few lights that light a model from several sides: one ambient and three directional.</summary>
