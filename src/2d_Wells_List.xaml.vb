@@ -111,7 +111,7 @@ Public Class _2D_Wells_List
                             ' With no data set selected, only "Numerical Data" is accepted, and it
                             ' is stored with no ID or name. Any other type leaves the well
                             ' unchanged.
-                            If anItem.cb_DataType.SelectedItem.ToString = "Numerical Data" Then
+                            If Not IsNothing(anItem.cb_DataType.SelectedItem) AndAlso anItem.cb_DataType.SelectedItem.ToString = "Numerical Data" Then
                                 vData = "Numerical Data"
                                 vID = Nothing
                                 vName = Nothing
