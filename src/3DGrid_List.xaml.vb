@@ -114,7 +114,7 @@ Public Class _3DGrid_List
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
     ''' <summary>
