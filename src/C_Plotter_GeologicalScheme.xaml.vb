@@ -563,10 +563,9 @@ Public Class c_Plotter_GeologicalScheme
     Private Sub SchemeMargin_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim mPlotMargin As Decimal = Me.Margin.Left
-            ' Decimal.TryParse sets the result to 0 when parsing fails, so the preset value is
-            ' lost. An empty answer from Cancel or non-numeric text arrives here as 0. The same
-            ' holds for every TryParse in the handlers below.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), mPlotMargin) 'Parse value
+            ' An empty answer from Cancel or non-numeric text fails to parse and changes nothing.
+            ' The same holds for every TryParse in the handlers below.
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), mPlotMargin) Then Exit Sub 'Parse value
 
             ' Only a changed, non-negative value is applied. The comparison uses the left margin
             ' only, and the new margin is the same on all four sides.
@@ -586,7 +585,7 @@ Public Class c_Plotter_GeologicalScheme
     Private Sub BorderWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iThickness As Decimal = PlotBorderThickness
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", myCanvasBorder.BorderThickness.Left), iThickness) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), iThickness) Then Exit Sub 'Parse value
 
             If iThickness >= 0 And iThickness <> PlotBorderThickness Then
                 ' The field is an Integer, so the Decimal is rounded on assignment (2.5 becomes 2,
@@ -628,7 +627,7 @@ Public Class c_Plotter_GeologicalScheme
             ' IntervalLength is OxyPlot's screen spacing between major ticks, so this value is in
             ' pixels, not depth units.
             Dim iWorkingValue As Decimal = myDepthAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> myDepthAxis.IntervalLength Then
                 myDepthAxis.IntervalLength = iWorkingValue
@@ -642,7 +641,7 @@ Public Class c_Plotter_GeologicalScheme
     Private Sub DepttAxis_SetWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> DepthAxisWidth Then
                 ' Applied to myDepthPlot.Width on the next redraw.
@@ -658,7 +657,7 @@ Public Class c_Plotter_GeologicalScheme
         Try
             ' Same rule as the depth axis interval, applied to the altitude axis.
             Dim iWorkingValue As Decimal = myAltAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> myAltAxis.IntervalLength Then
                 myAltAxis.IntervalLength = iWorkingValue
@@ -672,7 +671,7 @@ Public Class c_Plotter_GeologicalScheme
     Private Sub AltitudeAxis_SetWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> AltitudeAxisWidth Then
                 ' Applied to myAltitudePlot.Width on the next redraw.
@@ -769,9 +768,8 @@ Public Class c_Plotter_GeologicalScheme
     Private Sub HatchSize_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iHatchRatio As Decimal = HatchRatio
-            Decimal.TryParse(InputBox("Type the width of hatch in relation to text in %.", "Width", HatchRatio), iHatchRatio)
-            ' Only a changed, non-negative ratio is applied. Cancel or text that does not parse
-            ' arrives as 0.
+            If Not Decimal.TryParse(InputBox("Type the width of hatch in relation to text in %.", "Width", HatchRatio), iHatchRatio) Then Exit Sub
+            ' Only a changed, non-negative ratio is applied.
             If iHatchRatio >= 0 And iHatchRatio <> HatchRatio Then
                 HatchRatio = iHatchRatio
                 RedrawScheme()
