@@ -249,7 +249,7 @@ Public Class c_Plotter_NumericPlot
                     End If
                     Me.AttachedLegend.MyPlot.RefreshPlot(True)
                 Else
-                    If Me.ValueMin <> 1E+22 Then
+                    If Me.ValueMin <> 1E+22 And Me.ValueMin > 0 Then
 
                         Me.AttachedLegend.my_Log_Axis.Minimum = Me.ValueMin
                         Me.AttachedLegend.my_Log_Axis.AbsoluteMinimum = Me.ValueMin
@@ -347,10 +347,10 @@ Public Class c_Plotter_NumericPlot
         Try
 
             Dim result As Decimal = CDec(Me.Margin.Left)
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left)), result)
+            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left)), result)
             ' Negative values and the current value are ignored. An accepted value becomes a
             ' uniform margin on all four sides.
-            If result >= 0 And result <> Me.Margin.Left Then
+            If parsed And result >= 0 And result <> Me.Margin.Left Then
                 Me.Margin = New Windows.Thickness(result)
 
                 If Not IsNothing(Me.AttachedLegend) Then
@@ -409,7 +409,7 @@ Public Class c_Plotter_NumericPlot
 
         Try
             Dim result As Decimal = Me.DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.DepthAxisWidth)), result)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.DepthAxisWidth)), result) Then Exit Sub
             If result >= 0 And result <> Me.DepthAxisWidth Then
                 Me.DepthAxisWidth = result
                 Me.RedrawScheme()
@@ -425,8 +425,8 @@ Public Class c_Plotter_NumericPlot
             ' IntervalLength is the target on-screen spacing between major ticks, not a depth
             ' step. Larger values give fewer depth labels.
             Dim result As Decimal = CDec(MyPlot.ChartAxisDepth.IntervalLength)
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(MyPlot.ChartAxisDepth.IntervalLength)), result)
-            If result >= 0 And result <> MyPlot.ChartAxisDepth.IntervalLength Then
+            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(MyPlot.ChartAxisDepth.IntervalLength)), result)
+            If parsed And result >= 0 And result <> MyPlot.ChartAxisDepth.IntervalLength Then
                 MyPlot.ChartAxisDepth.IntervalLength = result
                 Me.RedrawScheme()
             End If
@@ -480,10 +480,10 @@ Public Class c_Plotter_NumericPlot
         Try
 
             Dim result As Decimal = CDec(Me.ActualWidth)
-            Decimal.TryParse(InputBox("Type the width value.", "Width", CStr(Me.ActualWidth)), result)
+            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type the width value.", "Width", CStr(Me.ActualWidth)), result)
             ' The comparison uses the rendered width, so entering the current ActualWidth changes
             ' nothing.
-            If result >= 0 And result <> Me.ActualWidth Then
+            If parsed And result >= 0 And result <> Me.ActualWidth Then
                 Me.Width = result
 
                 If Not IsNothing(Me.AttachedLegend) Then
@@ -792,6 +792,9 @@ Public Class c_Plotter_NumericPlot
                         ' The fill runs from X=0 to X2=Value at each depth, with Y and Y2 both
                         ' carrying that depth, so the area is drawn against a zero baseline.
                         PointData_Items.Add(New myDataClass.AreaSeriesPoints(0, My.Application.PointData_Items(j).Depth, My.Application.PointData_Items(j).Value, My.Application.PointData_Items(j).Depth))
+                        If 0 < Me.ValueMin Then
+                            Me.ValueMin = 0
+                        End If
                         If My.Application.PointData_Items(j).Value > Me.ValueMax Then
                             Me.ValueMax = My.Application.PointData_Items(j).Value
                         End If
@@ -857,10 +860,10 @@ Public Class c_Plotter_NumericPlot
                                 ' of the ones before it. With values 2, 3 and 5 at one depth,
                                 ' column 1 spans 0–2, column 2 spans 2–5 and column 3 spans 5–10.
                                 For kk = 1 To j
-                                    sum2 += dt.Rows(row)(kk)
+                                    If Not IsDBNull(dt.Rows(row)(kk)) Then sum2 += dt.Rows(row)(kk)
                                 Next
 
-                                sum1 = sum2 - dt.Rows(row)(j)
+                                sum1 = sum2 - If(IsDBNull(dt.Rows(row)(j)), 0D, dt.Rows(row)(j))
                                 dpth = dt.Rows(row)(0)
                                 listPoints.Add(New myDataClass.AreaSeriesPoints(sum1, dpth, sum2, dpth))
 
@@ -1003,10 +1006,10 @@ Public Class c_Plotter_NumericPlot
                                 ' fills between the total of the preceding columns (X) and the
                                 ' total including this column (X2).
                                 For kk = 1 To j
-                                    sum2 += dt.Rows(row)(kk)
+                                    If Not IsDBNull(dt.Rows(row)(kk)) Then sum2 += dt.Rows(row)(kk)
                                 Next
 
-                                sum1 = sum2 - dt.Rows(row)(j)
+                                sum1 = sum2 - If(IsDBNull(dt.Rows(row)(j)), 0D, dt.Rows(row)(j))
                                 dpth = dt.Rows(row)(0)
                                 listPoints.Add(New myDataClass.AreaSeriesPoints(sum1, dpth, sum2, dpth))
 
@@ -1202,10 +1205,10 @@ Public Class c_Plotter_NumericPlot
                             ' and 4, the first block spans 0–1 and the second 1–5 over that depth
                             ' range.
                             For kk = 2 To j
-                                sum2 += dt.Rows(row)(kk)
+                                If Not IsDBNull(dt.Rows(row)(kk)) Then sum2 += dt.Rows(row)(kk)
                             Next
 
-                            sum1 = sum2 - dt.Rows(row)(j)
+                            sum1 = sum2 - If(IsDBNull(dt.Rows(row)(j)), 0D, dt.Rows(row)(j))
                             dpth1 = dt.Rows(row)(0)
 
                             dpth2 = dt.Rows(row)(1)
