@@ -117,7 +117,7 @@ Public Class ExtLabel
                 FontDialog1.Font = New System.Drawing.Font(Label.FontFamily.ToString, Label.FontSize, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
             End If
             If FontDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Label.FontFamily = New Media.FontFamily(FontDialog1.Font.FontFamily.ToString)
+                Label.FontFamily = New Media.FontFamily(FontDialog1.Font.FontFamily.Name)
                 Label.FontSize = FontDialog1.Font.Size
                 If FontDialog1.Font.Bold Then
                     Label.FontWeight = FontWeights.Bold
@@ -170,9 +170,9 @@ Public Class ExtLabel
             ' sides alike.
             Dim tmpThickness As Decimal = BorderThickness.Left
             Dim result As String = InputBox("Type border width value.", "Border Width", tmpThickness)
-            ' If parsing fails, TryParse sets the value to 0, so an empty or non-numeric entry
-            ' sets the border width to 0.
-            Decimal.TryParse(result, tmpThickness)
+            ' A cancelled box returns an empty string; that and any non-numeric entry keep the
+            ' current width.
+            If Not Decimal.TryParse(result, tmpThickness) Then Return
             ' A negative entry leaves the current thickness unchanged.
             If tmpThickness >= 0 Then
                 BorderThickness = New Thickness(tmpThickness)
@@ -210,17 +210,21 @@ Public Class ExtLabel
     End Sub
 
     Private Sub SetMargin_Click(sender As Object, e As RoutedEventArgs)
-        Dim w_Margin As New WinMargin
-        w_Margin.txt_Bottom.Text = Margin.Bottom
-        w_Margin.txt_Left.Text = Margin.Left
-        w_Margin.txt_Right.Text = Margin.Right
-        w_Margin.txt_Top.Text = Margin.Top
-        w_Margin.ShowDialog()
-        If w_Margin.IsApply Then
-            ' The Thickness constructor takes left, top, right, bottom, which differs from the
-            ' order the fields are filled in above.
-            Margin = New Thickness(CDec(w_Margin.txt_Left.Text), CDec(w_Margin.txt_Top.Text), CDec(w_Margin.txt_Right.Text), CDec(w_Margin.txt_Bottom.Text))
-        End If
+        Try
+            Dim w_Margin As New WinMargin
+            w_Margin.txt_Bottom.Text = Margin.Bottom
+            w_Margin.txt_Left.Text = Margin.Left
+            w_Margin.txt_Right.Text = Margin.Right
+            w_Margin.txt_Top.Text = Margin.Top
+            w_Margin.ShowDialog()
+            If w_Margin.IsApply Then
+                ' The Thickness constructor takes left, top, right, bottom, which differs from the
+                ' order the fields are filled in above.
+                Margin = New Thickness(CDec(w_Margin.txt_Left.Text), CDec(w_Margin.txt_Top.Text), CDec(w_Margin.txt_Right.Text), CDec(w_Margin.txt_Bottom.Text))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        End Try
     End Sub
 
     Private Sub SetAlign_Click(sender As Object, e As RoutedEventArgs)
