@@ -255,11 +255,10 @@ Public Class ExtMap
                 ' GMaps.Instance is process-wide, so this access mode applies to every GMap
                 ' control in the application, not just this one.
                 GMap.NET.GMaps.Instance.Mode = GMap.NET.AccessMode.ServerAndCache
-                ' These read this map's position and zoom after the provider change but before the
-                ' dialog's view is copied in further down. So they hold the view as it was before
-                ' this apply.
-                myPosition = Me.myMap.Position
-                myZoom = Me.myMap.Zoom
+                ' These read the position and zoom from the dialog's map, which is the view copied
+                ' in further down. So they hold the view as it is after this apply.
+                myPosition = WinSettings.myMap.Position
+                myZoom = WinSettings.myMap.Zoom
 
 
                 ' Set Images for Markers and Visible
@@ -430,9 +429,9 @@ Public Class ExtMap
     Private Sub BorderWidth_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles BorderWidth.Click
         Try
             Dim BW As Decimal = Me.BorderThickness.Left
-            ' On a cancel, an empty reply or unparsable text, TryParse sets BW to 0. That removes
-            ' the border instead of keeping the old width.
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", BW), BW)
+            ' On a cancel, an empty reply or unparsable text, TryParse fails and the old width
+            ' is kept.
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", BW), BW) Then Exit Sub
             ' Negative widths are ignored and the current border stays.
             If BW >= 0 Then
                 ' A single value gives the same width on all four sides.
@@ -483,11 +482,15 @@ Public Class ExtMap
         win.txt_Top.Text = Me.Margin.Top
 
         win.ShowDialog()
-        If win.IsApply Then
-            ' Each box must hold a number, or CDec throws. Thickness takes left, top, right,
-            ' bottom, which is not the order the boxes were filled above.
-            Me.Margin = New Thickness(CDec(win.txt_Left.Text), CDec(win.txt_Top.Text), CDec(win.txt_Right.Text), CDec(win.txt_Bottom.Text))
-        End If
+        Try
+            If win.IsApply Then
+                ' Each box must hold a number, or CDec throws. Thickness takes left, top, right,
+                ' bottom, which is not the order the boxes were filled above.
+                Me.Margin = New Thickness(CDec(win.txt_Left.Text), CDec(win.txt_Top.Text), CDec(win.txt_Right.Text), CDec(win.txt_Bottom.Text))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        End Try
     End Sub
 
 
