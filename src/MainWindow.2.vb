@@ -155,6 +155,7 @@ Partial Public Class MainWindow
         ' Or evaluates both tests. The export runs when at least one of the two plots is set.
         If Not IsNothing(myActivePlot) Or Not IsNothing(myActive2DPlot) Then
             Me.Cursor = Cursors.Wait
+            Try
             Dim plotsave_FileDialog As New Forms.SaveFileDialog
             plotsave_FileDialog.Filter = ""
             plotsave_FileDialog.DefaultExt = ".png"
@@ -212,10 +213,10 @@ Partial Public Class MainWindow
                     End If
 
                     ' Late binding on Object reads ActualWidth and ActualHeight at run time and
-                    ' rounds them to whole pixels. The pixel count follows layout size while the
-                    ' DPI follows screen scaling. A paper that has never been laid out has zero
+                    ' rounds them to whole pixels. The pixel count is the layout size scaled by
+                    ' the screen DPI. A paper that has never been laid out has zero
                     ' size, which the RenderTargetBitmap constructor rejects.
-                    Dim rtb As New RenderTargetBitmap(p.ActualWidth, p.ActualHeight, dpiX, dpiY, PixelFormats.Pbgra32)
+                    Dim rtb As New RenderTargetBitmap(CInt(p.ActualWidth * dpiX / 96), CInt(p.ActualHeight * dpiY / 96), dpiX, dpiY, PixelFormats.Pbgra32)
                     rtb.Render(p)
                     ' Only one frame is added, so GIF and TIFF files hold a single page.
                     encoder.Frames.Add(BitmapFrame.Create(rtb))
@@ -238,7 +239,7 @@ Partial Public Class MainWindow
                         dpiY2d = 96 * source.CompositionTarget.TransformToDevice.M22
                     End If
 
-                    Dim rtb2d As New RenderTargetBitmap(p2d.ActualWidth, p2d.ActualHeight, dpiX2d, dpiY2d, PixelFormats.Pbgra32)
+                    Dim rtb2d As New RenderTargetBitmap(CInt(p2d.ActualWidth * dpiX2d / 96), CInt(p2d.ActualHeight * dpiY2d / 96), dpiX2d, dpiY2d, PixelFormats.Pbgra32)
                     rtb2d.Render(p2d)
                     encoder.Frames.Add(BitmapFrame.Create(rtb2d))
                     Using stm As Stream = File.Create(plotsave_FileDialog.FileName)
@@ -247,6 +248,9 @@ Partial Public Class MainWindow
                     End Using
                 End If
             End If
+            Catch ex As Exception
+                System.Windows.MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
             Me.Cursor = Cursors.Arrow
         Else
             ' This is reached only when neither a plot nor a 2D plot is active. No dialog is
@@ -311,7 +315,7 @@ Partial Public Class MainWindow
                             dpiY = 96 * source.CompositionTarget.TransformToDevice.M22
                         End If
 
-                        Dim rtb As New RenderTargetBitmap(p.ActualWidth, p.ActualHeight, dpiX, dpiY, PixelFormats.Pbgra32)
+                        Dim rtb As New RenderTargetBitmap(CInt(p.ActualWidth * dpiX / 96), CInt(p.ActualHeight * dpiY / 96), dpiX, dpiY, PixelFormats.Pbgra32)
                         rtb.Render(p)
                         encoder.Frames.Add(BitmapFrame.Create(rtb))
                         Using stm As Stream = File.Create(plotsave_FileDialog.FileName)
@@ -333,7 +337,7 @@ Partial Public Class MainWindow
                             dpiY2d = 96 * source.CompositionTarget.TransformToDevice.M22
                         End If
 
-                        Dim rtb2d As New RenderTargetBitmap(p2d.ActualWidth, p2d.ActualHeight, dpiX2d, dpiY2d, PixelFormats.Pbgra32)
+                        Dim rtb2d As New RenderTargetBitmap(CInt(p2d.ActualWidth * dpiX2d / 96), CInt(p2d.ActualHeight * dpiY2d / 96), dpiX2d, dpiY2d, PixelFormats.Pbgra32)
                         rtb2d.Render(p2d)
                         encoder.Frames.Add(BitmapFrame.Create(rtb2d))
                         Using stm As Stream = File.Create(plotsave_FileDialog.FileName)
