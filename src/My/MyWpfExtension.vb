@@ -1909,7 +1909,11 @@ Namespace My
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
                     ' Any exception from T's constructor propagates to the property getter, and
                     ' the caller's field is left Nothing.
-                    Return New T()
+                    Try
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 End If
                 Return Instance
             End Function
