@@ -14,10 +14,10 @@ Partial Public Class b
 
 #Region "Ribbon Button Events 3D_MaPToXaML"
     Private Sub rb_3D_AddSchape_Click(sender As Object, e As RoutedEventArgs)
+        Dim myShape As New MapWinGIS.Shapefile
         Try
             Dim myDlg As New System.Windows.Forms.OpenFileDialog()
             Dim myExt As String
-            Dim myShape As New MapWinGIS.Shapefile
 
             myDlg.Filter = "Shapefile (*.shp)|*.shp"
             myDlg.CheckFileExists = True
@@ -207,6 +207,7 @@ Partial Public Class b
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            myShape.Close()
         End Try
     End Sub
 
@@ -227,8 +228,8 @@ Partial Public Class b
     End Sub
 
     Private Sub rb_3D_AddGrid_Click(sender As Object, e As RoutedEventArgs)
+        Dim gridt As New MapWinGIS.Grid
         Try
-            Dim gridt As New MapWinGIS.Grid
             Dim mydlg As New System.Windows.Forms.OpenFileDialog
             mydlg.Title = "Import Grid"
             mydlg.Filter = gridt.CdlgFilter
@@ -290,6 +291,7 @@ Partial Public Class b
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            gridt.Close()
         End Try
     End Sub
 
@@ -500,7 +502,7 @@ Partial Public Class b
                     scrl.Arrange(New Rect(New System.Windows.Size(scrl.ActualWidth, scrl.ActualHeight)))
                     ' CInt rounds the fractional size. A grid with zero width or height makes this
                     ' constructor throw, and the Catch reports it.
-                    Dim rtb As New RenderTargetBitmap(CInt(scrl.ActualWidth), CInt(scrl.ActualHeight), Convert.ToDouble(realDpix), Convert.ToDouble(realDpiY), PixelFormats.Pbgra32)
+                    Dim rtb As New RenderTargetBitmap(CInt(scrl.ActualWidth * Convert.ToDouble(realDpix) / 96.0), CInt(scrl.ActualHeight * Convert.ToDouble(realDpiY) / 96.0), Convert.ToDouble(realDpix), Convert.ToDouble(realDpiY), PixelFormats.Pbgra32)
                     rtb.Render(vis)
 
                     Encoder.Frames.Add(BitmapFrame.Create(rtb))
