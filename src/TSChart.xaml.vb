@@ -175,9 +175,9 @@ Public Class TSChart
                     Dim myPoints As New List(Of myDataClass.TimeSeriesPoints)
 
                     For nt As Integer = 0 To Item.TimeSeries.Rows.Count - 1
-                        ' Rows without a date are skipped. A null value in a dated row makes CDec
-                        ' throw, which ends the whole redraw in the catch.
-                        If IsDBNull(Item.TimeSeries.Rows(nt)(0)) = False Then
+                        ' Rows without a date are skipped. A dated row with a null value in this
+                        ' column is skipped for this line only.
+                        If IsDBNull(Item.TimeSeries.Rows(nt)(0)) = False AndAlso IsDBNull(Item.TimeSeries.Rows(nt)(st)) = False Then
 
                             Dim x As Date = CDate(Item.TimeSeries.Rows(nt)(0))
                             Dim y As Decimal = CDec(Item.TimeSeries.Rows(nt)(st))
