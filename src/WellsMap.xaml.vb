@@ -188,10 +188,10 @@ Public Class WellsMap
             Next
             'Заповнюємо секциї
             For i As Integer = 0 To My.Application.GeoSections_List.Count - 1
-                Dim Lat As Decimal
-                Dim Lon As Decimal
-                Dim Lat2 As Decimal
-                Dim Lon2 As Decimal
+                Dim Lat As Decimal = 0
+                Dim Lon As Decimal = 0
+                Dim Lat2 As Decimal = 0
+                Dim Lon2 As Decimal = 0
                 For j As Integer = 0 To My.Application.WellsList.Count - 1
                     ' The first well whose ID matches wins. Sections find their wells by ID, not
                     ' by name.
@@ -692,9 +692,10 @@ Public Class WellsMap
                         dpiY = 96 * target.CompositionTarget.TransformToDevice.M22
                     End If
 
-                    ' The bitmap size is the control's ActualWidth and ActualHeight rounded to
-                    ' whole pixels. A map with zero size fails here and the error is shown.
-                    Dim rtb As New RenderTargetBitmap(CInt(frameworkElement.ActualWidth), CInt(frameworkElement.ActualHeight), Convert.ToDouble(dpiX), Convert.ToDouble(dpiY), PixelFormats.Pbgra32)
+                    ' The bitmap size is the control's ActualWidth and ActualHeight scaled by the
+                    ' DPI and rounded to whole pixels. A map with zero size fails here and the
+                    ' error is shown.
+                    Dim rtb As New RenderTargetBitmap(CInt(frameworkElement.ActualWidth * Convert.ToDouble(dpiX) / 96), CInt(frameworkElement.ActualHeight * Convert.ToDouble(dpiY) / 96), Convert.ToDouble(dpiX), Convert.ToDouble(dpiY), PixelFormats.Pbgra32)
                     rtb.Render(frameworkElement)
                     encoder.Frames.Add(BitmapFrame.Create(CType(rtb, BitmapSource)))
 
