@@ -38,7 +38,7 @@ Public Class WinChartAddRangeData
             Dim selectedWell As myDataClass.KeyValueString = cb_Well.SelectedItem
             Dim WellItems As New List(Of myDataClass.KeyValueString)
             For i = 0 To My.Application.RangeData_List.Count - 1
-                If My.Application.RangeData_Items.Item(i).WellID = selectedWell.ID Then
+                If My.Application.RangeData_List.Item(i).WellID = selectedWell.ID Then
                     WellItems.Add(New myDataClass.KeyValueString(My.Application.RangeData_List.Item(i).ID, My.Application.RangeData_List.Item(i).Name))
                 End If
             Next
