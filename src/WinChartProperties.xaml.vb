@@ -92,9 +92,10 @@ Public Class WinChartProperties
 
                 Next
 
-                Me.cb_ColorList.ItemsSource = Nothing
-                Me.cb_ColorList.ItemsSource = Me.PaletteColors
             End If
+
+            Me.cb_ColorList.ItemsSource = Nothing
+            Me.cb_ColorList.ItemsSource = Me.PaletteColors
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
