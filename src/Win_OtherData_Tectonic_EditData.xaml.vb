@@ -94,6 +94,8 @@ Public Class win_OtherData_Tectonic_EditData
 
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                    Finally
+                        myFile.Close()
                     End Try
 
                     If IsNothing(dt) = False Then
