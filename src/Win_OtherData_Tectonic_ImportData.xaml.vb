@@ -17,17 +17,17 @@ Public Class win_OtherData_Tectonic_ImportData
     ''' </summary>
     Private Sub win_OtherData_Tectonic_ImportData_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Try
-            For i = 1 To cb_Depth.Items.Count - 1
+            For i = 0 To cb_Depth.Items.Count - 1
                 If cb_Depth.Items(i).ToString.ToLower.Contains("dep") = True Then
                     cb_Depth.SelectedIndex = i
                 End If
             Next
-            For i = 1 To cb_Angle.Items.Count - 1
+            For i = 0 To cb_Angle.Items.Count - 1
                 If cb_Angle.Items(i).ToString.ToLower.Contains("ang") = True Then
                     cb_Angle.SelectedIndex = i
                 End If
             Next
-            For i = 1 To cb_Magnitude.Items.Count - 1
+            For i = 0 To cb_Magnitude.Items.Count - 1
                 If cb_Magnitude.Items(i).ToString.ToLower.Contains("mag") = True Then
                     cb_Magnitude.SelectedIndex = i
                 End If
@@ -44,11 +44,11 @@ Public Class win_OtherData_Tectonic_ImportData
     ''' <summary>
     ''' Combo indexes match the column indexes of dt because the lists were filled in column order.
     ''' An unmapped value stays 0. Text that CDec cannot read raises "Parsing Error" and leaves the
-    ''' dialog open. Rows converted before that remain in mydata, and the caller adds them once the
-    ''' dialog closes.
+    ''' dialog open. Rows converted before that are taken out of mydata again.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
         Dim angle, depth, magnitude As Decimal
+        Dim startCount As Integer = mydata.Count
         Try
             For i = 0 To dt.Rows.Count - 1
                 If cb_Depth.SelectedIndex >= 0 Then
@@ -70,6 +70,7 @@ Public Class win_OtherData_Tectonic_ImportData
             Next
             Me.Close()
         Catch ex As Exception
+            mydata.RemoveRange(startCount, mydata.Count - startCount)
             MessageBox.Show(ex.Message, "Parsing Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
