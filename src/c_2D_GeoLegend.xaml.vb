@@ -234,14 +234,16 @@ Public Class c_2D_GeoLegend
 
         If f.IsApply Then
             ' Zero or a negative number sets NaN, which returns the dimension to automatic sizing.
-            If f.txt_Height.Text > 0 Then
-                Me.Height = f.txt_Height.Text
+            Dim myHeight As Double
+            Dim myWidth As Double
+            If Double.TryParse(f.txt_Height.Text, myHeight) AndAlso myHeight > 0 Then
+                Me.Height = myHeight
             Else
                 Me.Height = Double.NaN
             End If
 
-            If f.txt_Width.Text > 0 Then
-                Me.Width = f.txt_Width.Text
+            If Double.TryParse(f.txt_Width.Text, myWidth) AndAlso myWidth > 0 Then
+                Me.Width = myWidth
             Else
                 Me.Width = Double.NaN
             End If
