@@ -35,6 +35,8 @@ Public Class c_Plotter_HeatMap
     Public IsVisibleAltitudeAxis As Boolean = False
     Public AltitudeStart As Decimal = 0
 
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
+
 
     Private Sub c_Plotter_HeatMap_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         ' Removing the inner grid margin lets the canvas and image use the full area.
@@ -66,7 +68,7 @@ Public Class c_Plotter_HeatMap
 
         ' A flat Y range leaves nothing to scale, so the border, axes and image are not updated
         ' either.
-        If HeatMapItem.YMin = HeatMapItem.YMax Then Exit Sub
+        If IsNothing(HeatMapItem) OrElse HeatMapItem.YMin = HeatMapItem.YMax Then Exit Sub
 
 
         Me.BorderThickness = New Thickness(PlotBorderThickness)
@@ -151,14 +153,18 @@ Public Class c_Plotter_HeatMap
                 ' The stream over BArray has a fixed size, so this write copies the same bytes
                 ' over themselves.
                 ms.Write(BArray, 0, BArray.Length)
-                ' GDI+ needs the stream to stay open while the bitmap is in use, so ms is not
-                ' closed here.
+                ' GDI+ needs the stream to stay open while the bitmap is in use, so ms is closed
+                ' only after the bitmap has been copied.
                 Dim bmap1 As System.Drawing.Bitmap = System.Drawing.Image.FromStream(ms, True)
+                Dim hBitmap As IntPtr = bmap1.GetHbitmap
 
                 ' This copies the GDI bitmap into a WPF BitmapSource that an Image control can
                 ' show.
-                Dim myBitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(bmap1.GetHbitmap, IntPtr.Zero, Int32Rect.Empty,
+                Dim myBitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, Int32Rect.Empty,
                                                                                               BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(hBitmap)
+                bmap1.Dispose()
+                ms.Dispose()
 
                 tImage.Source = myBitmapSource
             End If
@@ -401,9 +407,8 @@ Public Class c_Plotter_HeatMap
     Private Sub SchemeMargin_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = Me.Margin.Left
-            ' When parsing fails or the box is cancelled, TryParse sets t to 0, so the margin
-            ' becomes 0 rather than keeping the old value.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), t)
+            ' When parsing fails or the box is cancelled, the margin keeps its old value.
+            If Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), t) = False Then Exit Sub
             ' Only the left margin is compared and the value is applied to all four sides.
             If t >= 0 And System.Convert.ToDouble(t) <> Me.Margin.Left Then
                 Me.Margin = New Thickness(t)
@@ -421,7 +426,7 @@ Public Class c_Plotter_HeatMap
     Private Sub BorderWidth_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = PlotBorderThickness
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", myCanvasBorder.BorderThickness.Left), t)
+            If Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), t) = False Then Exit Sub
             ' PlotBorderThickness is an Integer, so t is rounded on assignment, e.g. 2.5 becomes
             ' 2.
             If t >= 0 And t <> PlotBorderThickness Then
@@ -466,7 +471,7 @@ Public Class c_Plotter_HeatMap
     Private Sub DepttAxis_SetWidth_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), t)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), t) Then Exit Sub
             If t >= 0 And t <> DepthAxisWidth Then
                 DepthAxisWidth = t
                 Call RedrawScheme()
@@ -480,7 +485,7 @@ Public Class c_Plotter_HeatMap
     Private Sub AltitudeAxis_SetInterval_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = myAltAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), t)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), t) Then Exit Sub
             ' IntervalLength is a Double, so the comparison is made in Double.
             If t >= 0 And System.Convert.ToDouble(t) <> myAltAxis.IntervalLength Then
                 myAltAxis.IntervalLength = t
@@ -495,7 +500,7 @@ Public Class c_Plotter_HeatMap
     Private Sub AltitudeAxis_SetWidth_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), t)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), t) Then Exit Sub
             If t >= 0 And t <> AltitudeAxisWidth Then
                 AltitudeAxisWidth = t
                 Call RedrawScheme()
@@ -584,7 +589,7 @@ Public Class c_Plotter_HeatMap
     Private Sub DepthAxis_SetInterval_Click(sender As System.Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim t As Decimal = MyHeatMap.ChartAxisDepth.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", MyHeatMap.ChartAxisDepth.IntervalLength), t)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", MyHeatMap.ChartAxisDepth.IntervalLength), t) Then Exit Sub
             If t >= 0 And System.Convert.ToDouble(t) <> MyHeatMap.ChartAxisDepth.IntervalLength Then
                 MyHeatMap.ChartAxisDepth.IntervalLength = t
                 Call RedrawScheme()
