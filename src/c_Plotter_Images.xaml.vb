@@ -392,10 +392,10 @@ Public Class c_Plotter_Images
     Private Sub SchemeMargin_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewMargin As Decimal = Me.Margin.Left
-            ' On failure TryParse writes 0 into NewMargin, and a cancelled InputBox returns an
-            ' empty string. So unreadable or cancelled input sets the margin to 0 unless it is
-            ' already 0. The same holds for the border width, interval and axis width prompts.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), NewMargin)
+            ' A cancelled InputBox returns an empty string. Unreadable or cancelled input fails to
+            ' parse and changes nothing. The same holds for the border width, interval and axis
+            ' width prompts.
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), NewMargin) Then Exit Sub
             If NewMargin >= 0 And NewMargin <> CType(Me.Margin.Left, Decimal) Then
 
                 ' One value is applied to all four sides.
@@ -414,7 +414,7 @@ Public Class c_Plotter_Images
     Private Sub BorderWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewMargin As Decimal = CType(PlotBorderThickness, Decimal)
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", myCanvasBorder.BorderThickness.Left), NewMargin)
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), NewMargin) Then Exit Sub
             If NewMargin >= 0 And NewMargin <> CType(PlotBorderThickness, Decimal) Then
                 ' PlotBorderThickness is an Integer, so a fractional width is rounded on
                 ' assignment; 2.5 becomes 2.
@@ -458,7 +458,7 @@ Public Class c_Plotter_Images
     Private Sub DepthAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewValue As Decimal = CType(myDepthAxis.IntervalLength, Decimal)
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), NewValue)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), NewValue) Then Exit Sub
             If NewValue >= 0 And NewValue <> CType(myDepthAxis.IntervalLength, Decimal) Then
                 myDepthAxis.IntervalLength = NewValue
                 ''Перерисовываем график
@@ -472,7 +472,7 @@ Public Class c_Plotter_Images
     Private Sub DepttAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewValue As Decimal = DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), NewValue)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), NewValue) Then Exit Sub
             If NewValue >= 0 And NewValue <> DepthAxisWidth Then
                 DepthAxisWidth = NewValue
                 ''Перерисовываем график
@@ -486,7 +486,7 @@ Public Class c_Plotter_Images
     Private Sub AltitudeAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewValue As Decimal = CType(myAltAxis.IntervalLength, Decimal)
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), NewValue)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), NewValue) Then Exit Sub
             If NewValue >= 0 And NewValue <> CType(myAltAxis.IntervalLength, Decimal) Then
                 myAltAxis.IntervalLength = NewValue
                 ''Перерисовываем график
@@ -500,7 +500,7 @@ Public Class c_Plotter_Images
     Private Sub AltitudeAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim NewValue As Decimal = AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), NewValue)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), NewValue) Then Exit Sub
             If NewValue >= 0 And NewValue <> AltitudeAxisWidth Then
                 AltitudeAxisWidth = NewValue
                 ''Перерисовываем график
