@@ -68,9 +68,8 @@ Partial Public Class c_Plotter_Legend
     Private Sub SchemeMargin_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim myV As New Decimal(Me.Margin.Left)
-            ' TryParse leaves myV at 0 when the text is empty or not a number, so a cleared or
-            ' cancelled box counts as 0 here.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), myV)
+            ' A cleared or cancelled box, or text that is not a number, changes nothing.
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), myV) Then Exit Sub
             If myV >= 0 And myV <> Me.Margin.Left Then
                 ' The typed value is stored plus 5 on left, top and right, with the bottom kept at
                 ' 0. Typing 10 gives (15,15,15,0). The prompt shows Margin.Left, so it already
@@ -85,7 +84,7 @@ Partial Public Class c_Plotter_Legend
     Private Sub BorderWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim myV As New Decimal(Me.BorderThickness.Left)
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", Me.BorderThickness.Left), myV)
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", Me.BorderThickness.Left), myV) Then Exit Sub
             If myV >= 0 And myV <> Me.BorderThickness.Left Then
                 ' One width goes to all four sides. Only Left is compared, since this handler
                 ' keeps the sides equal.
@@ -141,13 +140,13 @@ Partial Public Class c_Plotter_Legend
             End If
 
             If dlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                my_Ln_Axis.Font = dlg.Font.FontFamily.ToString
+                my_Ln_Axis.Font = dlg.Font.FontFamily.Name
                 my_Ln_Axis.FontSize = dlg.Font.Size
 
-                my_DateAxis.Font = dlg.Font.FontFamily.ToString
+                my_DateAxis.Font = dlg.Font.FontFamily.Name
                 my_DateAxis.FontSize = dlg.Font.Size
 
-                my_Log_Axis.Font = dlg.Font.FontFamily.ToString
+                my_Log_Axis.Font = dlg.Font.FontFamily.Name
                 my_Log_Axis.FontSize = dlg.Font.Size
                 If dlg.Font.Bold = True Then
                     my_Ln_Axis.FontWeight = FontWeights.Bold
@@ -157,8 +156,8 @@ Partial Public Class c_Plotter_Legend
                     my_Ln_Axis.FontWeight = FontWeights.Regular
                     my_DateAxis.FontWeight = FontWeights.Regular
                     my_Log_Axis.FontWeight = FontWeights.Regular
-                    MyPlot.RefreshPlot(True)
                 End If
+                MyPlot.RefreshPlot(True)
             End If
 
         Catch ex As Exception
@@ -189,7 +188,7 @@ Partial Public Class c_Plotter_Legend
             ' IntervalLength is an on-screen tick spacing, not a data step. The same value goes to
             ' all three axes.
             Decimal.TryParse(InputBox("Type values inverval.", "Border Width", my_Ln_Axis.IntervalLength), myV)
-            If myV >= 0 And myV <> my_Ln_Axis.IntervalLength Then
+            If myV > 0 And myV <> my_Ln_Axis.IntervalLength Then
                 my_Log_Axis.IntervalLength = CType(myV, Double)
                 my_Ln_Axis.IntervalLength = CType(myV, Double)
                 my_DateAxis.IntervalLength = CType(myV, Double)
