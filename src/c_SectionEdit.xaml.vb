@@ -55,6 +55,9 @@ Public Class c_SectionEdit
     Dim WellBottom As Decimal
     Dim WellFrom As Well_Item
     Dim WellTo As Well_Item
+
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
+    End Function
     '--------------------------------------------------------
 
     Private Sub c_SectionEdit_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
@@ -108,9 +111,8 @@ Public Class c_SectionEdit
                     WellTop = WellTo.Z
                 End If
 
-                ' The bottom comes from the well with the greater Depth, not from comparing the
-                ' two bottom altitudes.
-                If WellFrom.Depth > WellTo.Depth Then
+                ' The bottom comes from the lower of the two bottom altitudes.
+                If WellFrom.Z - WellFrom.Depth < WellTo.Z - WellTo.Depth Then
                     WellBottom = WellFrom.Z - WellFrom.Depth
                 Else
                     WellBottom = WellTo.Z - WellTo.Depth
@@ -251,7 +253,10 @@ Public Class c_SectionEdit
                                 Next
                             Next
 
-                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(FillImageNew.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                            Dim hFill As IntPtr = FillImageNew.GetHbitmap()
+                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hFill, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                            DeleteObject(hFill)
+                            FillImageNew.Dispose()
                             Dim imageBrush As New ImageBrush
                             imageBrush.ImageSource = TmpSource
                             imageBrush.Viewport = New Rect(0, 0, imageBrush.ImageSource.Width, imageBrush.ImageSource.Height)
@@ -340,7 +345,10 @@ Public Class c_SectionEdit
                                 Next
                             Next
 
-                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(FillImageNew.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                            Dim hFill As IntPtr = FillImageNew.GetHbitmap()
+                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hFill, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                            DeleteObject(hFill)
+                            FillImageNew.Dispose()
                             Dim imageBrush As New ImageBrush
                             imageBrush.ImageSource = TmpSource
                             imageBrush.Viewport = New Rect(0, 0, imageBrush.ImageSource.Width, imageBrush.ImageSource.Height)
@@ -437,7 +445,11 @@ Public Class c_SectionEdit
                 ms.Write(bytes, 0, bytes.Length)
                 Dim MemData As System.Drawing.Bitmap = System.Drawing.Image.FromStream(ms, True)
 
-                Dim bitSrc As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(MemData.GetHbitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                Dim hHeat As IntPtr = MemData.GetHbitmap
+                Dim bitSrc As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hHeat, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                DeleteObject(hHeat)
+                MemData.Dispose()
+                ms.Dispose()
                 Img_HeatMap.Source = bitSrc
             End If
 
@@ -617,7 +629,9 @@ Public Class c_SectionEdit
 
             If Dialog.isApply Then
                 ' Cleared first because the chosen layer may be the one being edited.
-                SelectedLayer = Nothing
+                SelectedLayer = New SchemeSegment
+                TopList.Clear()
+                BottomList.Clear()
 
                 Scheme.SectionSegments.Remove(Dialog.myList.SelectedItem)
                 Refresh()
