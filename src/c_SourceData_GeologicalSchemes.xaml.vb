@@ -202,7 +202,6 @@ Public Class c_SourceData_GeologicalSchemes
     Public Sub EditSchemeVisualPropertiesOfAllSchemes()
         Try
             Dim aWind As New win_GeologicalScheme_EditVisualProperties
-            Dim eg As myDataClass.GeologicalScheme_Group = myList.SelectedItems(0)
 
             ' The literal "All" is passed as both the well and the scheme identifier.
             aWind.WellID = "All"
