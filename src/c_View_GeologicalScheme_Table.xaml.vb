@@ -82,10 +82,10 @@ Public Class c_View_GeologicalScheme_Table
             Clipboard.Clear()
             Clipboard.SetText(myText)
 
-            Me.Cursor = Cursors.Arrow
-
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
     End Sub
     ''' <summary>
