@@ -55,6 +55,7 @@ Public Class c_View_HeatMap_Table
             '------------------------------------------------------------------------------------------------
             Me.Cursor = Cursors.Arrow 'set cursor: the end of long running process
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
