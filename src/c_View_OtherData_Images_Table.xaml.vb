@@ -79,6 +79,8 @@ Public Class c_View_OtherData_Images_Table
             Me.Cursor = Cursors.Arrow 'set cursor: the end of long running process
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
     End Sub
 
