@@ -80,6 +80,7 @@ Public Class c_View_OtherData_Text_Table
 
 
         Catch ex As Exception
+            Me.Cursor = Input.Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
@@ -96,6 +97,7 @@ Public Class c_View_OtherData_Text_Table
         Dim List As ListView = ex.myList
         ' The edited item is the first selection in the main window's other-data list, not this
         ' control's ItemID.
+        If List.SelectedItems.Count = 0 Then Exit Sub
         Dim SelItem As OtherData_Group = List.SelectedItems.Item(0)
 
         win.ItemID = SelItem.ID
