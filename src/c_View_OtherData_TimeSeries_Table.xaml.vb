@@ -72,7 +72,7 @@ Public Class c_View_OtherData_TimeSeries_Table
                 Dim nZ As Decimal
                 For nDataPoint = 0 To Item.TimeSeries.Rows.Count - 1
                     ' Rows with no time value are left out of every series.
-                    If IsDBNull(Item.TimeSeries.Rows.Item(nDataPoint).Item(0)) = False Then
+                    If IsDBNull(Item.TimeSeries.Rows.Item(nDataPoint).Item(0)) = False AndAlso IsDBNull(Item.TimeSeries.Rows.Item(nDataPoint).Item(N1)) = False Then
                         nX = Item.TimeSeries.Rows.Item(nDataPoint).Item(0)
                         nZ = Item.TimeSeries.Rows.Item(nDataPoint).Item(N1)
                         DataSeries.Add(New myDataClass.TimeSeriesPoints(nX, nZ))
@@ -151,6 +151,7 @@ Public Class c_View_OtherData_TimeSeries_Table
             Me.Cursor = Input.Cursors.Arrow
 
         Catch ex As Exception
+            Me.Cursor = Input.Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
     End Sub
