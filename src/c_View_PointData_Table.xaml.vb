@@ -67,6 +67,7 @@ Partial Public Class c_View_PointData_Table
             Windows.Clipboard.SetText(myText)
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
 
         End Try
