@@ -64,10 +64,11 @@ Class c_View_PointSumData_Table
                 ' With row values 3 and 5 in columns 1 and 2, column 2's band spans 3 to 8, and
                 ' column 1's spans 0 to 3.
                 For i = 1 To Col
+                    If IsDBNull(myPointSumData.Item(0).myDataTable.Rows(Row).Item(i)) Then Continue For
                     mySum += myPointSumData.Item(0).myDataTable.Rows(Row).Item(i)
                 Next
 
-                myY2 = mySum - myPointSumData.Item(0).myDataTable.Rows(Row).Item(Col)
+                myY2 = mySum - If(IsDBNull(myPointSumData.Item(0).myDataTable.Rows(Row).Item(Col)), 0D, CDec(myPointSumData.Item(0).myDataTable.Rows(Row).Item(Col)))
                 myY = myPointSumData.Item(0).myDataTable.Rows(Row).Item(0)
                 myPoints.Add(New myDataClass.AreaSeriesPoints(myY2, myY, mySum, myY))
             Next
