@@ -416,10 +416,9 @@ Public Class c_Plotter_Text
     Private Sub SchemeMargin_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As New Decimal(Me.Margin.Left)
-            ' Decimal.TryParse writes 0 into val when the text is not a number, which includes
-            ' Cancel, so Cancel sets the margin to 0 unless it already is 0. The single value
+            ' Text that is not a number, which includes Cancel, changes nothing. The single value
             ' becomes a uniform margin.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), val)
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), val) Then Exit Sub
             If val >= 0 And val <> Me.Margin.Left Then
                 Me.Margin = New Thickness(val)
                 If Not IsNothing(AttachedLegend) Then
@@ -435,10 +434,9 @@ Public Class c_Plotter_Text
     Private Sub BorderWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As New Decimal(PlotBorderThickness)
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", Me.myCanvasBorder.BorderThickness.Left), val)
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), val) Then Exit Sub
             ' PlotBorderThickness is an Integer, so the Decimal is rounded to even on assignment:
-            ' 2.5 becomes 2 and 3.5 becomes 4. The legend gets the unrounded value. Cancel or
-            ' non-numeric input parses as 0 and removes the border.
+            ' 2.5 becomes 2 and 3.5 becomes 4. The legend gets the unrounded value.
             If val >= 0 And val <> PlotBorderThickness Then
                 PlotBorderThickness = val
                 If Not IsNothing(AttachedLegend) Then
@@ -474,9 +472,8 @@ Public Class c_Plotter_Text
     Private Sub DepthAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As New Decimal(Me.myDepthAxis.IntervalLength)
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", Me.myDepthAxis.IntervalLength), val)
-            ' The interval is kept only on the axis object, not in a field. Cancel or non-numeric
-            ' input parses as 0.
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", Me.myDepthAxis.IntervalLength), val) Then Exit Sub
+            ' The interval is kept only on the axis object, not in a field.
             If val >= 0 And val <> Me.myDepthAxis.IntervalLength Then
                 Me.myDepthAxis.IntervalLength = val
                 RedrawScheme()
@@ -489,9 +486,7 @@ Public Class c_Plotter_Text
     Private Sub DepttAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As Decimal = DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), val)
-            ' Cancel or non-numeric input parses as 0, which leaves the axis shown but with no
-            ' width.
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), val) Then Exit Sub
             If val >= 0 And val <> DepthAxisWidth Then
                 DepthAxisWidth = val
                 RedrawScheme()
@@ -504,9 +499,8 @@ Public Class c_Plotter_Text
     Private Sub AltitudeAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As New Decimal(Me.myAltAxis.IntervalLength)
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", Me.myAltAxis.IntervalLength), val)
-            ' The interval is kept only on the axis object, not in a field. Cancel or non-numeric
-            ' input parses as 0.
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", Me.myAltAxis.IntervalLength), val) Then Exit Sub
+            ' The interval is kept only on the axis object, not in a field.
             If val >= 0 And val <> Me.myAltAxis.IntervalLength Then
                 Me.myAltAxis.IntervalLength = val
                 RedrawScheme()
@@ -519,9 +513,7 @@ Public Class c_Plotter_Text
     Private Sub AltitudeAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim val As Decimal = AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), val)
-            ' Cancel or non-numeric input parses as 0, which leaves the axis shown but with no
-            ' width.
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), val) Then Exit Sub
             If val >= 0 And val <> AltitudeAxisWidth Then
                 AltitudeAxisWidth = val
                 RedrawScheme()
@@ -615,7 +607,7 @@ Public Class c_Plotter_Text
                 winFont.Font = New System.Drawing.Font(Me.lbFontStyle.ToString, Me.lbFontSize, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
             End If
             If winFont.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Me.lbFontStyle = New System.Windows.Media.FontFamily(winFont.Font.FontFamily.ToString)
+                Me.lbFontStyle = New System.Windows.Media.FontFamily(winFont.Font.FontFamily.Name)
                 ' System.Drawing.Font sizes are in points, while WPF FontSize is in
                 ' device-independent pixels of 1/96 inch. The number is copied unscaled, so 12 pt
                 ' in the dialog draws at 12 px, which is 9 pt. Only family, size and bold are
