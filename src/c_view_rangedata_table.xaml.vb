@@ -32,9 +32,10 @@ Public Class c_View_RangeData_Table
 
             Clipboard.Clear()
             Clipboard.SetText(myString)
-            Me.Cursor = Cursors.Arrow
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
 
     End Sub
