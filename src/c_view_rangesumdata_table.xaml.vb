@@ -22,9 +22,9 @@ Public Class c_View_RangeSumData_Table
         Next
 
         Dim myGrid As New GridView
-        ' Only the first matching entry is used; when its table is Nothing the list and plot keep
-        ' their previous content.
-        If IsNothing(myList_RangeSumData(0).myDataTable) Then
+        ' Only the first matching entry is used; when no entry matches or its table is Nothing the
+        ' list and plot keep their previous content.
+        If myList_RangeSumData.Count = 0 OrElse IsNothing(myList_RangeSumData(0).myDataTable) Then
             Exit Sub
         End If
 
@@ -57,6 +57,7 @@ Public Class c_View_RangeSumData_Table
             Dim mySeriesColor As Color = SeriesColorsList(j - 2)
 
             For i = 0 To myList_RangeSumData(0).myDataTable.Rows.Count - 1
+                If HasEmptyCell(myList_RangeSumData(0).myDataTable.Rows(i), j) Then Continue For
                 Dim myFromDepth As Decimal = 0
                 Dim myToDepth As Decimal = 0
                 Dim myPropertyValue1 As Decimal = 0
@@ -166,5 +167,12 @@ Public Class c_View_RangeSumData_Table
     Private Sub c_View_RangeSumData_Table_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Refresh_Click()
     End Sub
+
+    Private Function HasEmptyCell(row As DataRow, lastColumn As Integer) As Boolean
+        For c = 0 To lastColumn
+            If IsDBNull(row.Item(c)) Then Return True
+        Next
+        Return False
+    End Function
 
 End Class
