@@ -151,6 +151,7 @@ Public Class win_GeologicalScheme_EditData
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
                     End Try
+                    myReader.Close()
 
                     If (IsNothing(dt) = False) Then
                         dataVisualize.dataGrid.AutoGenerateColumns = True
