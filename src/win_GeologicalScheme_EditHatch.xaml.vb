@@ -88,6 +88,7 @@ Public Class win_GeologicalScheme_EditHatch
             Me.myHatch.RedrawHatch()
 
         Catch ex As Exception
+            Me.Cursor = System.Windows.Input.Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
@@ -110,9 +111,10 @@ Public Class win_GeologicalScheme_EditHatch
                     Me.myHatch.Geology.BackgroundColor = Me.cnv_Background.SelectedColor.ToString
                     Me.myHatch.Geology.ForegroundColor = Me.cnv_Foreground.SelectedColor.ToString
                     Me.myHatch.Geology.HatchRotation = Me.myRotation.Value
-                    ' A custom path takes precedence over the list selection. HatchStyle and
+                    ' A custom path takes precedence over the list selection unless the standard
+                    ' option is chosen and a pattern is selected. HatchStyle and
                     ' HatchFile are kept exclusive: one is set and the other cleared.
-                    If txt_Custom.Text = "" Then
+                    If txt_Custom.Text = "" OrElse (Me.rb_Stadnard.IsChecked.GetValueOrDefault() AndAlso Not IsNothing(selItem)) Then
                         Me.myHatch.Geology.HatchStyle = selItem.FileName
                         Me.myHatch.Geology.HatchFile = Nothing
                     Else
