@@ -269,12 +269,12 @@ Partial Public Class win_GeologicalScheme_EditVisualProperties
                 If dlg.ShowDialog = True Then
                     If File.Exists(dlg.FileName) Then
                         Dim nList As New List(Of GeoSettings)
-                        Dim reader As New StreamReader(dlg.FileName)
+                        Using reader As New StreamReader(dlg.FileName)
                         Dim x As New XmlSerializer(nList.GetType())
                         ' A file that is not a serialized List(Of GeoSettings) makes Deserialize
                         ' throw, and the outer Catch shows the message.
                         nList = DirectCast(x.Deserialize(reader), List(Of GeoSettings))
-                        reader.Close()
+                        End Using
                         If IsNothing(nList) = False Then
                             If nList.Count > 0 Then
                                 ' Imported values only change the rows in this dialog; the scheme
