@@ -17,13 +17,13 @@ Public Class win_GeologicalScheme_ImportData
 
         Try
             ' Starts at 1 because index 0 means "not mapped"; item i stands for column i - 1 of
-            ' dt. There is no Exit For, so the last item containing the substring is the one
-            ' selected.
+            ' dt. Except for To, where the first match wins so that a later "Total" is not taken,
+            ' the last item containing the substring is the one selected.
             For i As Integer = 1 To cb_From.Items.Count - 1
                 If cb_From.Items(i).ToString.ToLower.Contains("from") Then cb_From.SelectedIndex = i
             Next
             For i As Integer = 1 To cb_To.Items.Count - 1
-                If cb_To.Items(i).ToString.ToLower.Contains("to") Then cb_To.SelectedIndex = i
+                If cb_To.Items(i).ToString.ToLower.Contains("to") Then cb_To.SelectedIndex = i : Exit For
             Next
             For i As Integer = 1 To cb_Comment.Items.Count - 1
                 If cb_Comment.Items(i).ToString.ToLower.Contains("comm") Then cb_Comment.SelectedIndex = i
@@ -49,6 +49,7 @@ Public Class win_GeologicalScheme_ImportData
     End Sub
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
 
+        Dim startCount As Integer = mydata.Count
         Try
 
             ' An unmapped depth stays 0, the Decimal default.
@@ -59,8 +60,8 @@ Public Class win_GeologicalScheme_ImportData
             Dim _id As String
             Dim _comment As String
 
-            ' A cell that fails to convert to Decimal or String throws; rows added before it stay
-            ' in mydata and the window stays open.
+            ' A cell that fails to convert to Decimal or String throws; rows added before it are
+            ' removed from mydata and the window stays open.
             For i As Integer = 0 To dt.Rows.Count - 1
                 If cb_From.SelectedIndex > 0 Then _from = dt.Rows(i).Item(cb_From.SelectedIndex - 1)
                 If cb_To.SelectedIndex > 0 Then _to = dt.Rows(i).Item(cb_To.SelectedIndex - 1)
@@ -79,6 +80,7 @@ Public Class win_GeologicalScheme_ImportData
             Next
             Me.Close()
         Catch ex As Exception
+            mydata.RemoveRange(startCount, mydata.Count - startCount)
             MessageBox.Show(ex.Message, "Parsing Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
