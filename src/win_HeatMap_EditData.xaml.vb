@@ -88,6 +88,7 @@ Public Class win_HeatMap_EditData
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
                     End Try
+                    parsor.Close()
 
                     If IsNothing(dt1) = False Then
                         win.dataGrid.AutoGenerateColumns = True
