@@ -15,23 +15,22 @@ Public Class win_HeatMap_ImportData
     Private Sub win_HeatMap_ImportData_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
 
         Try
-            ' Starts at 1, so the first item is never auto-selected; with several matches the last
-            ' one wins.
-            For i As Integer = 1 To cb_Depth.Items.Count - 1
+            ' With several matches the last one wins.
+            For i As Integer = 0 To cb_Depth.Items.Count - 1
 
                 If cb_Depth.Items.Item(i).ToString.ToLower.Contains("dep") Then
 
                     cb_Depth.SelectedIndex = i
                 End If
             Next
-            For i As Integer = 1 To cb_Value.Items.Count - 1
+            For i As Integer = 0 To cb_Value.Items.Count - 1
 
                 If cb_Value.Items.Item(i).ToString.ToLower.Contains("val") Then
 
                     cb_Value.SelectedIndex = i
                 End If
             Next
-            For i As Integer = 1 To cb_Y.Items.Count - 1
+            For i As Integer = 0 To cb_Y.Items.Count - 1
 
                 ' Matches any name containing the letter y.
                 If cb_Y.Items.Item(i).ToString.ToLower.Contains("y") Then
@@ -53,6 +52,7 @@ Public Class win_HeatMap_ImportData
 
   
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
+        Dim startCount As Integer = mydata.Count
 
         Try
 
@@ -71,7 +71,7 @@ Public Class win_HeatMap_ImportData
                 If cb_Depth.SelectedIndex >= 0 Then
 
                     ' CDec throws on DBNull or non-numeric text; the Catch reports it and keeps
-                    ' the window open with the rows already added.
+                    ' the window open, dropping the rows added by this attempt.
                     x = CDec(dt.Rows(i).Item(cb_Depth.SelectedIndex))
                 End If
 
@@ -98,6 +98,7 @@ Public Class win_HeatMap_ImportData
             Me.Close()
         Catch ex As Exception
 
+            mydata.RemoveRange(startCount, mydata.Count - startCount)
             MessageBox.Show(ex.Message, "Parsing Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
