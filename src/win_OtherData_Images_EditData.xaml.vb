@@ -184,12 +184,14 @@ Public Class win_OtherData_Images_EditData
             WINN.Uprav()
             WINN.ShowDialog()
             If WINN.Mode = "Update" Then
-                ' FileName is assigned before the CDec conversions, so a conversion failure leaves
-                ' the entry with the new file but its old depths.
-                Item.FileName = WINN.Item.FileName
-                Item.DepthFrom = CDec(WINN.txt_DepthFrom.Text)
-                Item.DepthTo = CDec(WINN.txt_DepthTo.Text)
-                Item.DepthIn = CDec(WINN.txt_DepthIn.Text)
+                ' The new values go into a fresh entry that replaces the row in the working copy,
+                ' so a conversion failure leaves the row as it was.
+                Dim Edited As New myDataClass.ImageData(Item.WellID, Item.ItemID, WINN.Item.FileName, CDec(WINN.txt_DepthFrom.Text), CDec(WINN.txt_DepthTo.Text), CDec(WINN.txt_DepthIn.Text))
+                Edited.HorizontalAlignment = Item.HorizontalAlignment
+                Edited.VerticalAlignment = Item.VerticalAlignment
+                Edited.Stretch = Item.Stretch
+                Me.Items(Me.Items.IndexOf(Item)) = Edited
+                Item = Edited
                 Select Case WINN.cb_HorizontalAlignment.SelectedIndex
                     Case Is = 0
                         Item.HorizontalAlignment = Windows.HorizontalAlignment.Left
