@@ -108,22 +108,24 @@ Partial Public Class win_OtherData_Text_EditData
     winUpdateNew.txt_Text.Text = selItem.Label
 
     If IsNothing(selItem.FileName) = False And selItem.FileName <> "" Then
-      Dim source2 As System.Windows.Media.Imaging.BitmapImage = New System.Windows.Media.Imaging.BitmapImage()
-      source2.BeginInit()
-      ' UriKind.Absolute requires FileName to be a full path or URI.
-      source2.UriSource = New Uri(selItem.FileName, UriKind.Absolute)
-      source2.EndInit()
-      winUpdateNew.img_Sample.Source = source2
+      Try
+        Dim source2 As System.Windows.Media.Imaging.BitmapImage = New System.Windows.Media.Imaging.BitmapImage()
+        source2.BeginInit()
+        ' UriKind.Absolute requires FileName to be a full path or URI.
+        source2.UriSource = New Uri(selItem.FileName, UriKind.Absolute)
+        source2.EndInit()
+        winUpdateNew.img_Sample.Source = source2
+      Catch ex As Exception
+        winUpdateNew.img_Sample.Source = Nothing
+      End Try
     End If
 
     winUpdateNew.Uprav()
     winUpdateNew.ShowDialog()
     If winUpdateNew.Mode = "Update" Then
-      selItem.FileName = winUpdateNew.Item.FileName
-      selItem.DepthFrom = winUpdateNew.txt_DepthFrom.Text
-      selItem.DepthTo = winUpdateNew.txt_DepthTo.Text
-      selItem.DepthIn = winUpdateNew.txt_DepthIn.Text
-      selItem.Label = winUpdateNew.txt_Text.Text
+      ' The edit goes into a fresh entry that replaces the row in this working copy, so the shared
+      ' entry changes only when Save Changes is pressed.
+      Items(Items.IndexOf(selItem)) = New myDataClass.LabelData(selItem.WellID, selItem.ItemID, winUpdateNew.txt_Text.Text, winUpdateNew.Item.FileName, winUpdateNew.txt_DepthFrom.Text, winUpdateNew.txt_DepthTo.Text, winUpdateNew.txt_DepthIn.Text)
       myGrid.ItemsSource = Nothing
       myGrid.ItemsSource = Items
     End If
