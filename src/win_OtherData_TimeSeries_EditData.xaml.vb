@@ -46,10 +46,10 @@ Public Class win_OtherData_TimeSeries_EditData
 			For ColumnCount As Integer = 1 To Me.myData.Columns.Count - 1
 				Dim myDataPoints As New List(Of myDataClass.TimeSeriesPoints)
 				For row As Integer = 0 To Me.myData.Rows.Count - 1
-					' Rows without a date are skipped. Every other cell is converted from text,
-					' and one that is not a date or number raises and stops plotting the remaining
-					' series.
-					If IsDBNull(Me.myData.Rows(row)(0)) = False Then
+					' Rows without a date, and missing values, are skipped. Every other cell is
+					' converted from text, and one that is not a date or number raises and stops
+					' plotting the remaining series.
+					If IsDBNull(Me.myData.Rows(row)(0)) = False AndAlso IsDBNull(Me.myData.Rows(row)(ColumnCount)) = False Then
 						Dim i As Date = Me.myData.Rows(row)(0)
 						Dim j As Decimal = Me.myData.Rows(row)(ColumnCount)
 						myDataPoints.Add(New myDataClass.TimeSeriesPoints(i, j))
@@ -85,8 +85,8 @@ Public Class win_OtherData_TimeSeries_EditData
 				Dim currentRow As String() = Nothing
 				Dim FileReader As String = myOpenFileDialog.FileName
 				If File.Exists(myOpenFileDialog.FileName) Then
-					Dim sr As StreamReader = New StreamReader(myOpenFileDialog.FileName)
-					Dim rdr As FileIO.TextFieldParser = New FileIO.TextFieldParser(FileReader)
+					Using sr As StreamReader = New StreamReader(myOpenFileDialog.FileName)
+					Using rdr As FileIO.TextFieldParser = New FileIO.TextFieldParser(FileReader)
 					rdr.TextFieldType = FileIO.FieldType.Delimited
 					rdr.Delimiters = New String() {ControlChars.Tab} ' Tab delimited
 
@@ -119,6 +119,8 @@ Public Class win_OtherData_TimeSeries_EditData
 					End If
 					sr.Close()
 					sr.Dispose()
+					End Using
+					End Using
 				End If
 			End If
 		Catch ex As Exception
