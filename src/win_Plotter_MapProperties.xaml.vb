@@ -429,10 +429,9 @@ Public Class Win_Plotter_MapProperties
 
                     marker.Shape = bitmapImage
                     marker.ZIndex = 2
-                    ' The offset is fixed at half the default 30 px size, so the icon is centred
-                    ' on the well only at size 30. At size 60 the well point falls 15 px right of
-                    ' and below the icon's top-left corner, not at its centre (30, 30).
-                    marker.Offset = New Windows.Point(-15, -15)
+                    ' The offset is half the chosen size, so the icon is centred on the well at
+                    ' any size.
+                    marker.Offset = New Windows.Point(-bitmapImage.Width / 2, -bitmapImage.Height / 2)
                     myMap.Markers.Add(marker)
                 End If
 
@@ -457,7 +456,7 @@ Public Class Win_Plotter_MapProperties
 
                         marker.Shape = bitmapImage
                         marker.ZIndex = 1
-                        marker.Offset = New Windows.Point(-15, -15)
+                        marker.Offset = New Windows.Point(-bitmapImage.Width / 2, -bitmapImage.Height / 2)
                         myMap.Markers.Add(marker)
                     Else
                         ' With the main well hidden, the selected well is drawn with the
@@ -477,7 +476,7 @@ Public Class Win_Plotter_MapProperties
 
                             marker.Shape = bitmapImage
                             marker.ZIndex = 1
-                            marker.Offset = New Windows.Point(-15, -15)
+                            marker.Offset = New Windows.Point(-bitmapImage.Width / 2, -bitmapImage.Height / 2)
                             myMap.Markers.Add(marker)
                         End If
                     End If
