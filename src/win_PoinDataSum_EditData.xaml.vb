@@ -117,6 +117,8 @@ Public Class win_PoinDataSum_EditData
                             End While
                         Catch ex As Exception
                             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                        Finally
+                            tfp.Close()
                         End Try
                         If Not IsNothing(DT) Then
                             win.dataGrid.AutoGenerateColumns = True
@@ -277,6 +279,7 @@ Public Class win_PoinDataSum_EditData
         If Not IsNothing(win.dt) AndAlso win.dt.Rows.Count > 0 Then
             win.ShowDialog()
         End If
+        Try
         If win.pridavam And win.dt.Rows.Count > 0 Then
             Items.DepthColumn = win.cb_Depth.SelectedItem.ToString()
             Dim DTN As DataTable
@@ -337,5 +340,8 @@ Public Class win_PoinDataSum_EditData
             myGrid.ItemsSource = Nothing
             myGrid.ItemsSource = Items.myDataTable.AsDataView()
         End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        End Try
     End Sub
 End Class
