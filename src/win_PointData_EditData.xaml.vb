@@ -157,6 +157,7 @@ Public Class win_PointData_EditData
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
                     End Try
+                    tfp.Close()
                     If Not IsNothing(dt) Then
                         win_importData.dataGrid.AutoGenerateColumns = True
                         win_importData.dataGrid.ItemsSource = dt.AsDataView()
