@@ -38,6 +38,7 @@ Public Class win_PointData_Import_Data
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
+        Dim startCount As Integer = mydata.Count
         Try
             For i As Integer = 0 To dt.Rows.Count - 1
                 '* Collecting Measured Depth
@@ -46,7 +47,7 @@ Public Class win_PointData_Import_Data
                 ' Index 0 is the blank entry and leaves the field at 0.
                 If cb_Depth.SelectedIndex > 0 Then
                     ' The cell text is converted to Decimal. An empty or non-numeric cell throws,
-                    ' and the window stays open with the rows converted so far already in mydata.
+                    ' and the window stays open with no rows from this attempt left in mydata.
                     Depth = dt.Rows(i).Item(cb_Depth.SelectedIndex - 1)
                 End If
                 If cb_Value.SelectedIndex > 0 Then
@@ -62,6 +63,7 @@ Public Class win_PointData_Import_Data
             Close()
 
         Catch ex As Exception
+            mydata.RemoveRange(startCount, mydata.Count - startCount)
             MessageBox.Show(ex.Message, "Parsing Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
