@@ -135,6 +135,8 @@ Public Class win_RangeData_EditData
                             End While
                         Catch ex As Exception
                             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                        Finally
+                            parser.Close()
                         End Try
 
                         If Not IsNothing(dt) Then
