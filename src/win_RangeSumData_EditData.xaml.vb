@@ -146,6 +146,7 @@ Public Class win_RangeSumData_EditData
                             ImportData.Chck_ValuesColumns.ItemsSource = Zxu
 
                         End If
+                        parser.Close()
                         myStream1.Close()
                         myStream1.Dispose()
                     End If
@@ -319,6 +320,7 @@ Public Class win_RangeSumData_EditData
             If Not ImportData.dt.Rows.Count = 0 Then ImportData.ShowDialog()
         End If
 
+        Try
         ' Not applies after the comparison, so this reads as pridavam = True.
         If Not ImportData.pridavam = False AndAlso ImportData.dt.Rows.Count > 0 Then
 
@@ -391,6 +393,9 @@ Public Class win_RangeSumData_EditData
             myGrid.ItemsSource = Nothing
             myGrid.ItemsSource = Items.myDataTable.AsDataView
         End If
+        Catch ex As Exception
+            Windows.MessageBox.Show(ex.Message, "Error", Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Error)
+        End Try
 
     End Sub
 End Class
