@@ -11,9 +11,8 @@ Public Class win_RangeSumData_ImportData
 
     Private Sub win_RangeSumData_ImportData_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
       
-        ' Index 0 is never preselected, and the last match wins. Headers "From", "To", "Total"
-        ' leave cb_Depth empty and put "Total" in cb_Depth2.
-        For i As Integer = 1 To cb_Depth.Items.Count - 1
+        ' Headers "From", "To", "Total" put "From" in cb_Depth and "To" in cb_Depth2.
+        For i As Integer = 0 To cb_Depth.Items.Count - 1
             If cb_Depth.Items(i).ToString.ToLower.Contains("from") = True Then
                 cb_Depth.SelectedIndex = i
             End If
@@ -22,6 +21,7 @@ Public Class win_RangeSumData_ImportData
         For i As Integer = 1 To cb_Depth2.Items.Count - 1
             If cb_Depth2.Items(i).ToString.ToLower.Contains("to") = True Then
                 cb_Depth2.SelectedIndex = i
+                Exit For
             End If
         Next
 
