@@ -174,9 +174,8 @@ Public Class c_Plotter_CustomText
 
         Try
             Dim maginvalue As New Decimal(Me.Margin.Left)
-            ' TryParse writes 0 when parsing fails. The prefilled current margin is not kept on
-            ' empty or non-numeric input.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), maginvalue)
+            ' Empty (cancelled) or non-numeric input keeps the current margin.
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), maginvalue) Then Exit Sub
 
             If maginvalue >= 0 And Not maginvalue = Me.Margin.Left Then
 
@@ -200,7 +199,7 @@ Public Class c_Plotter_CustomText
 
         Try
             Dim widthvalue As New Decimal(PlotBorderThickness)
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", myCanvasBorder.BorderThickness.Left), widthvalue)
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), widthvalue) Then Exit Sub
 
             If widthvalue >= 0 And Not widthvalue = PlotBorderThickness Then
 

@@ -352,7 +352,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub SchemeMargin_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim mPlotMargin As Decimal = Me.Margin.Left
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), mPlotMargin) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), mPlotMargin) Then Exit Sub 'Parse value
 
             If mPlotMargin >= 0 And mPlotMargin <> Me.Margin.Left Then
                 Me.Margin = New Thickness(mPlotMargin) 'Update scheme margin.
@@ -369,7 +369,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub BorderWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iThickness As Decimal = PlotBorderThickness
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), iThickness) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), iThickness) Then Exit Sub 'Parse value
 
             If iThickness >= 0 And iThickness <> PlotBorderThickness Then
                 PlotBorderThickness = iThickness
@@ -406,7 +406,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub DepthAxis_SetInterval_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = myDepthAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values interval.", "Interval", myDepthAxis.IntervalLength), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values interval.", "Interval", myDepthAxis.IntervalLength), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> myDepthAxis.IntervalLength Then
                 myDepthAxis.IntervalLength = iWorkingValue
@@ -420,7 +420,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub DepthAxis_SetWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = DepthAxisWidth
-            Decimal.TryParse(InputBox("Type the width value.", "Width", DepthAxisWidth), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type the width value.", "Width", DepthAxisWidth), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> DepthAxisWidth Then
                 DepthAxisWidth = iWorkingValue
@@ -434,7 +434,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub AltitudeAxis_SetInterval_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = myAltAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values interval.", "Interval", myAltAxis.IntervalLength), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type values interval.", "Interval", myAltAxis.IntervalLength), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> myAltAxis.IntervalLength Then
                 myAltAxis.IntervalLength = iWorkingValue
@@ -448,7 +448,7 @@ Public Class c_Plotter_TechnicalScheme
     Private Sub AltitudeAxis_SetWidth_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             Dim iWorkingValue As Decimal = AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type the width value.", "Width", AltitudeAxisWidth), iWorkingValue) 'Parse value
+            If Not Decimal.TryParse(InputBox("Type the width value.", "Width", AltitudeAxisWidth), iWorkingValue) Then Exit Sub 'Parse value
 
             If iWorkingValue >= 0 And iWorkingValue <> AltitudeAxisWidth Then
                 AltitudeAxisWidth = iWorkingValue

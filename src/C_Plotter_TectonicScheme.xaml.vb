@@ -407,10 +407,9 @@ Public Class c_Plotter_TectonicScheme
     Private Sub SchemeMargin_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim OutValue_BorderSize As Decimal = Me.Margin.Left
-            ' If the text does not parse, TryParse writes 0 into the value, so the seed from
-            ' Me.Margin.Left does not survive. Only a value that differs from the current left
-            ' margin triggers a change.
-            Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left), -1, -1), OutValue_BorderSize)
+            ' Text that does not parse changes nothing. Only a value that differs from the current
+            ' left margin triggers a change.
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left), -1, -1), OutValue_BorderSize) Then Exit Sub
 
             If OutValue_BorderSize >= 0 And OutValue_BorderSize <> Me.Margin.Left Then
 
@@ -433,10 +432,8 @@ Public Class c_Plotter_TectonicScheme
             Dim OutValue_BorderSize As Decimal = Me.PlotBorderThickness
             ' CInt rounds half to even, so 2.5 is stored as 2. The legend still receives the
             ' unrounded value.
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", CStr(Me.myCanvasBorder.BorderThickness.Left), -1, -1), OutValue_BorderSize)
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", CStr(Me.PlotBorderThickness), -1, -1), OutValue_BorderSize) Then Exit Sub
 
-            ' As with the margin, unparsable input becomes 0 and then counts as a valid border
-            ' width.
             If OutValue_BorderSize >= 0 And OutValue_BorderSize <> Me.PlotBorderThickness Then
                 Me.PlotBorderThickness = CInt(OutValue_BorderSize)
 
@@ -475,7 +472,7 @@ Public Class c_Plotter_TectonicScheme
     Private Sub DepthAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim OutValue_Interval As Decimal = Me.myDepthAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.myDepthAxis.IntervalLength), -1, -1), OutValue_Interval)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.myDepthAxis.IntervalLength), -1, -1), OutValue_Interval) Then Exit Sub
 
             ' 0 passes this check and is written to IntervalLength.
             If OutValue_Interval >= 0 And OutValue_Interval <> Me.myDepthAxis.IntervalLength Then
@@ -491,7 +488,7 @@ Public Class c_Plotter_TectonicScheme
     Private Sub DepttAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim OutValue_Width As Decimal = Me.DepthAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.DepthAxisWidth), -1, -1), OutValue_Width)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.DepthAxisWidth), -1, -1), OutValue_Width) Then Exit Sub
 
             ' The width is only stored here. It takes effect through RedrawScheme, and only while
             ' the axis is visible.
@@ -511,7 +508,7 @@ Public Class c_Plotter_TectonicScheme
     Private Sub AltitudeAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim OutValue_Interval As Decimal = Me.myAltAxis.IntervalLength
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.myAltAxis.IntervalLength), -1, -1), OutValue_Interval)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.myAltAxis.IntervalLength), -1, -1), OutValue_Interval) Then Exit Sub
 
             If OutValue_Interval >= 0 And OutValue_Interval <> Me.myAltAxis.IntervalLength Then
 
@@ -526,7 +523,7 @@ Public Class c_Plotter_TectonicScheme
     Private Sub AltitudeAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim OutValue_Width As Decimal = Me.AltitudeAxisWidth
-            Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.AltitudeAxisWidth), -1, -1), OutValue_Width)
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(Me.AltitudeAxisWidth), -1, -1), OutValue_Width) Then Exit Sub
 
             If OutValue_Width >= 0 And OutValue_Width <> Me.AltitudeAxisWidth Then
 

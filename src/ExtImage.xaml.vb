@@ -161,9 +161,8 @@ Public Class ExtImage
             ' The width is applied to all four sides, so the left side stands for the current
             ' value.
             Dim right As Decimal = Me.BorderThickness.Left
-            ' TryParse writes zero when parsing fails, so an empty or unreadable entry sets a zero
-            ' width. A negative entry leaves the border unchanged.
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", right), right)
+            ' An empty or unreadable entry, like a negative one, leaves the border unchanged.
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", right), right) Then Exit Sub
             If right < 0 Then Exit Sub
             Me.BorderThickness = New Thickness(System.Convert.ToDouble(right))
         Catch ex As Exception

@@ -114,9 +114,8 @@ Public Class ExtTextBox
             ' Only the left side is read back, and the new value is applied to all four sides.
             Dim th As Thickness = Me.BorderThickness
             Dim d As New Decimal(th.Left)
-            ' A failed parse, including empty input from a cancelled box, sets d to zero and
-            ' removes the border.
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", d), d)
+            ' A failed parse, including empty input from a cancelled box, keeps the border.
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", d), d) Then Exit Sub
             ' Negative widths are ignored.
             If d >= 0 Then
                 Me.BorderThickness = New Thickness(d)

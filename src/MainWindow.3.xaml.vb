@@ -298,8 +298,8 @@ Partial Public Class MainWindow
             Dim givenThickness As Decimal = 0
             ' Only the left side is shown as the current value, and the new Thickness is uniform,
             ' so any differing top, right or bottom thickness is replaced. Zero is accepted, which
-            ' removes the border, and an empty or unparsable entry also parses to 0.
-            Decimal.TryParse(InputBox("Set plot paper border thickness.", "Plot Border Thickness", myActivePlot.Plot_Paper.BorderThickness.Left), givenThickness)
+            ' removes the border; an empty or unparsable entry changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot paper border thickness.", "Plot Border Thickness", myActivePlot.Plot_Paper.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActivePlot.Plot_Paper.BorderThickness = New Thickness(givenThickness)
@@ -391,8 +391,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActivePlot) Then
             Dim givenThickness As Decimal = 0
             ' Same rules as the paper border: uniform thickness, zero accepted, and empty or
-            ' unparsable input gives 0.
-            Decimal.TryParse(InputBox("Set plot header border thickness.", "Header Border Thickness", myActivePlot.Plot_Header.BorderThickness.Left), givenThickness)
+            ' unparsable input changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot header border thickness.", "Header Border Thickness", myActivePlot.Plot_Header.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActivePlot.Plot_Header.BorderThickness = New Thickness(givenThickness)
@@ -457,8 +457,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActivePlot) Then
             Dim givenThickness As Decimal = 0
             ' Same rules as the paper border: uniform thickness, zero accepted, and empty or
-            ' unparsable input gives 0.
-            Decimal.TryParse(InputBox("Set plot footer border thickness.", "Footer Border Thickness", myActivePlot.Plot_Footer.BorderThickness.Left), givenThickness)
+            ' unparsable input changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot footer border thickness.", "Footer Border Thickness", myActivePlot.Plot_Footer.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActivePlot.Plot_Footer.BorderThickness = New Thickness(givenThickness)
@@ -522,8 +522,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActivePlot) Then
             Dim givenThickness As Decimal = 0
             ' Same rules as the paper border: uniform thickness, zero accepted, and empty or
-            ' unparsable input gives 0.
-            Decimal.TryParse(InputBox("Set plot body border thickness.", "Body Border Thickness", myActivePlot.Plot_Body.BorderThickness.Left), givenThickness)
+            ' unparsable input changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot body border thickness.", "Body Border Thickness", myActivePlot.Plot_Body.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActivePlot.Plot_Body.BorderThickness = New Thickness(givenThickness)

@@ -165,8 +165,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActive2DPlot) Then
             Dim givenThickness As Decimal = 0
             ' Uniform thickness on all four sides; zero is accepted, and empty or unparsable input
-            ' gives 0.
-            Decimal.TryParse(InputBox("Set plot paper border thickness.", "Plot Border Thickness", myActive2DPlot.Plot_Paper.BorderThickness.Left), givenThickness)
+            ' changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot paper border thickness.", "Plot Border Thickness", myActive2DPlot.Plot_Paper.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActive2DPlot.Plot_Paper.BorderThickness = New Thickness(givenThickness)
@@ -273,8 +273,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActive2DPlot) Then
             Dim givenThickness As Decimal = 0
             ' Uniform thickness on all four sides; zero is accepted, and empty or unparsable input
-            ' gives 0.
-            Decimal.TryParse(InputBox("Set plot header border thickness.", "Header Border Thickness", myActive2DPlot.Plot_Header.BorderThickness.Left), givenThickness)
+            ' changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot header border thickness.", "Header Border Thickness", myActive2DPlot.Plot_Header.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActive2DPlot.Plot_Header.BorderThickness = New Thickness(givenThickness)
@@ -368,8 +368,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActive2DPlot) Then
             Dim givenThickness As Decimal = 0
             ' Uniform thickness on all four sides; zero is accepted, and empty or unparsable input
-            ' gives 0.
-            Decimal.TryParse(InputBox("Set plot footer border thickness.", "Footer Border Thickness", myActive2DPlot.Plot_Footer.BorderThickness.Left), givenThickness)
+            ' changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot footer border thickness.", "Footer Border Thickness", myActive2DPlot.Plot_Footer.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActive2DPlot.Plot_Footer.BorderThickness = New Thickness(givenThickness)
@@ -463,8 +463,8 @@ Partial Public Class MainWindow
         If Not IsNothing(myActive2DPlot) Then
             Dim givenThickness As Decimal = 0
             ' Uniform thickness on all four sides; zero is accepted, and empty or unparsable input
-            ' gives 0.
-            Decimal.TryParse(InputBox("Set plot body border thickness.", "Body Border Thickness", myActive2DPlot.Plot_Body.BorderThickness.Left), givenThickness)
+            ' changes nothing.
+            If Not Decimal.TryParse(InputBox("Set plot body border thickness.", "Body Border Thickness", myActive2DPlot.Plot_Body.BorderThickness.Left), givenThickness) Then Exit Sub
 
             If givenThickness >= 0 Then
                 myActive2DPlot.Plot_Body.BorderThickness = New Thickness(givenThickness)

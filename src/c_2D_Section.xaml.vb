@@ -1679,9 +1679,9 @@ Public Class c_2D_Section
 
         Try
             Dim Margin As Decimal = 0
-            ' Cancel or non-numeric input parses as 0, which puts both margins back to the XAML
+            ' Cancel or non-numeric input changes nothing; 0 puts both margins back to the XAML
             ' values.
-            Decimal.TryParse(InputBox("Type the value of horizontal margin.", "Margin", 0), Margin)
+            If Not Decimal.TryParse(InputBox("Type the value of horizontal margin.", "Margin", 0), Margin) Then Exit Sub
 
             If Margin >= 0 Then
 
@@ -1709,9 +1709,8 @@ Public Class c_2D_Section
         Try
 
             Dim inter As Decimal = DistanceAxis.IntervalLength
-            ' Cancel or non-numeric input parses as 0. That value passes the check and is applied
-            ' whenever it differs from the current interval.
-            Decimal.TryParse(InputBox("Type distance axis inverval.", "Axis Interval", DistanceAxis.IntervalLength), inter)
+            ' Cancel or non-numeric input changes nothing.
+            If Not Decimal.TryParse(InputBox("Type distance axis inverval.", "Axis Interval", DistanceAxis.IntervalLength), inter) Then Exit Sub
 
             If inter >= 0 And inter <> DistanceAxis.IntervalLength Then
 
@@ -1733,8 +1732,8 @@ Public Class c_2D_Section
         Try
 
             Dim inter As Decimal = AltitudeAxis.IntervalLength
-            ' This follows the same parse rules as the distance axis: a failed parse gives 0.
-            Decimal.TryParse(InputBox("Type altitude axis inverval.", "Axis Interval", AltitudeAxis.IntervalLength), inter)
+            ' This follows the same parse rules as the distance axis.
+            If Not Decimal.TryParse(InputBox("Type altitude axis inverval.", "Axis Interval", AltitudeAxis.IntervalLength), inter) Then Exit Sub
 
             If inter >= 0 And inter <> AltitudeAxis.IntervalLength Then
 
@@ -1757,9 +1756,9 @@ Public Class c_2D_Section
 
             Dim Opct As Decimal = Opacity_HeatMaps * 100
             ' The value is entered as a percentage. For example, 40 is stored as 0.4. Cancel or a
-            ' failed parse gives 0, which makes the layer fully transparent.
-            Decimal.TryParse(InputBox("Set opacity of heat maps objects as value between 0 - 100." _
-                                                            , "Opacity", Opct), Opct)
+            ' failed parse changes nothing.
+            If Not Decimal.TryParse(InputBox("Set opacity of heat maps objects as value between 0 - 100." _
+                                                            , "Opacity", Opct), Opct) Then Exit Sub
 
             If Opct >= 0 And Opct <= 100 Then
 
@@ -1781,8 +1780,8 @@ Public Class c_2D_Section
         Try
 
             Dim Opct As Decimal = Opacity_Geology * 100
-            Decimal.TryParse(InputBox("Set opacity of geological scheme objects as value between 0 - 100." _
-                                                            , "Opacity", Opct), Opct)
+            If Not Decimal.TryParse(InputBox("Set opacity of geological scheme objects as value between 0 - 100." _
+                                                            , "Opacity", Opct), Opct) Then Exit Sub
 
             If Opct >= 0 And Opct <= 100 Then
 
@@ -1805,8 +1804,8 @@ Public Class c_2D_Section
 
             Dim Opct As Decimal = Opacity_Well * 100
             ' This is stored as a fraction, the same way as the other opacities.
-            Decimal.TryParse(InputBox("Set opacity of wells objects as value between 0 - 100." _
-                                                            , "Opacity", Opct), Opct)
+            If Not Decimal.TryParse(InputBox("Set opacity of wells objects as value between 0 - 100." _
+                                                            , "Opacity", Opct), Opct) Then Exit Sub
 
             If Opct >= 0 And Opct <= 100 Then
 
@@ -1914,8 +1913,8 @@ Public Class c_2D_Section
         Try
 
             Dim S_Width As Decimal = BorderThickness.Left
-            ' One value sets a uniform border on all four sides. A failed parse gives 0.
-            Decimal.TryParse(InputBox("Type border width value.", "Border Width", BorderThickness.Left), S_Width)
+            ' One value sets a uniform border on all four sides. A failed parse changes nothing.
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", BorderThickness.Left), S_Width) Then Exit Sub
 
             If S_Width >= 0 And S_Width <> BorderThickness.Left Then
 
