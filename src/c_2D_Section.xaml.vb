@@ -20,6 +20,9 @@ Public Class c_2D_Section
     ''' expected to share a well.
     ''' </summary>
     Public SelectedSection As New List(Of GeoSection)
+
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
+    End Function
     ''' <summary>
     ''' Data sets chosen in the Wells Data dialog. Each is drawn only where its WellID matches a
     ''' well in the chain.
@@ -285,9 +288,13 @@ Public Class c_2D_Section
 
                         ' The GDI+ bitmap is converted to a WPF BitmapSource through an HBITMAP,
                         ' because WPF cannot use System.Drawing images directly.
+                        Dim hBitmap As IntPtr = img.GetHbitmap
                         Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = _
-                    Interop.Imaging.CreateBitmapSourceFromHBitmap(img.GetHbitmap, IntPtr.Zero, _
+                    Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, _
                         Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
+                        DeleteObject(hBitmap)
+                        img.Dispose()
+                        strm.Dispose()
 
                         HeatMap_Image.Source = bitmapsource
 
@@ -404,8 +411,11 @@ Public Class c_2D_Section
                                             End If
                                         Next
                                     Next
-                                    Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = Interop.Imaging.CreateBitmapSourceFromHBitmap(img.GetHbitmap, IntPtr.Zero, _
+                                    Dim hBitmap As IntPtr = img.GetHbitmap
+                                    Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, _
                                         Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
+                                    DeleteObject(hBitmap)
+                                    img.Dispose()
 
 
                                     Dim CBrush As New ImageBrush

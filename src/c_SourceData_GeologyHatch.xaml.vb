@@ -8,6 +8,9 @@ Imports System.Windows.Media.Imaging
 Public Class c_SourceData_GeologyHatch
     Public Geology As myDataClass.GeologicalScheme_Item
 
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
+    End Function
+
     ''' <summary>
     ''' Geology must be set before the control loads, or RedrawHatch must be called again
     ''' afterwards.
@@ -51,9 +54,12 @@ Public Class c_SourceData_GeologyHatch
                         Next
                     Next
 
+                    Dim hBitmap As IntPtr = bmp.GetHbitmap()
                     Dim bm As Media.Imaging.BitmapSource = Interop.Imaging.CreateBitmapSourceFromHBitmap( _
-                            bmp.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, _
+                            hBitmap, IntPtr.Zero, Int32Rect.Empty, _
                             BitmapSizeOptions.FromEmptyOptions)
+                    DeleteObject(hBitmap)
+                    bmp.Dispose()
 
                     g_Image.ImageSource = bm
                     g_Image.Viewport = New Rect(0, 0, g_Image.ImageSource.Width, g_Image.ImageSource.Height)
