@@ -165,7 +165,7 @@ Partial Public Class c_SourceData_PoinData_List
 
             Dim doc As New AvalonDock.DocumentContent
             doc.Title = "Point Data Set - " & scheme.Name
-            doc.Tag = "c_View_GeologicalScheme_Table"
+            doc.Tag = "c_View_PointData_Table"
             doc.Icon = New BitmapImage(New Uri("pack://application:,,,/Images\DataPanel\Geological Scheme_16.png"))
             doc.Content = cont
 
