@@ -9,9 +9,9 @@ Public Class win_PointDataSum_ImportData
         End If
     End Sub
     Private Sub win_PointDataSum_ImportData_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
-        ' Index 0 is skipped. The last item whose name contains "depth" in any letter case wins,
-        ' so the user only has to pick when no column matches.
-        For i As Integer = 1 To cb_Depth.Items.Count - 1
+        ' The last item whose name contains "depth" in any letter case wins, so the user only has
+        ' to pick when no column matches.
+        For i As Integer = 0 To cb_Depth.Items.Count - 1
             If cb_Depth.Items(i).ToString.ToLower.Contains("depth") Then
                 cb_Depth.SelectedIndex = i
             End If

@@ -14,12 +14,13 @@ Public Class win_RangeData_ImportData
 
 
     Private Sub win_RangeData_ImportData_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
-        ' Entry 0 is skipped. If several headers match, the last match is selected.
+        ' Entry 0 is skipped. If several headers match, the last match is selected, except for
+        ' the To column, where the first match wins so that a later "Total" is not taken.
         For index = 1 To cb_Depth.Items.Count - 1
             If cb_Depth.Items(index).ToString.ToLower.Contains("from") Then cb_Depth.SelectedIndex = index
         Next
         For index = 1 To cb_Depth2.Items.Count - 1
-            If cb_Depth2.Items(index).ToString.ToLower.Contains("to") Then cb_Depth2.SelectedIndex = index
+            If cb_Depth2.Items(index).ToString.ToLower.Contains("to") Then cb_Depth2.SelectedIndex = index : Exit For
         Next
         For index = 1 To cb_Value.Items.Count - 1
             If cb_Value.Items(index).ToString.ToLower.Contains("val") Then cb_Value.SelectedIndex = index
@@ -32,7 +33,8 @@ Public Class win_RangeData_ImportData
 
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
         ' The first cell that CDec cannot convert stops the loop and shows the error. The window
-        ' stays open, and rows added before it remain in mydata.
+        ' stays open, and rows added before it are taken out of mydata again.
+        Dim startCount As Integer = mydata.Count
         Try
             Dim d1, d2, v As Decimal
             For rowindex = 0 To dt.Rows.Count - 1
@@ -48,6 +50,7 @@ Public Class win_RangeData_ImportData
 
             Me.Close()
         Catch ex As Exception
+            mydata.RemoveRange(startCount, mydata.Count - startCount)
             MessageBox.Show(ex.Message, "Parsing Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
