@@ -60,6 +60,7 @@ Public Class c_View_OtherData_Tectonic_Table
             '------------------------------------------------------------------------------------------------
             Me.Cursor = Cursors.Arrow 'set cursor: the end of long running process
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
             MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
