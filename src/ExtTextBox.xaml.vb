@@ -161,10 +161,14 @@ Public Class ExtTextBox
         temp.txt_Top.Text = Me.Margin.Top
         temp.ShowDialog()
 
-        If temp.IsApply = True Then
-            ' Thickness takes left, top, right, bottom in that order.
-            Me.Margin = New Thickness(CDec(temp.txt_Left.Text), CDec(temp.txt_Top.Text), CDec(temp.txt_Right.Text), CDec(temp.txt_Bottom.Text))
-        End If
+        Try
+            If temp.IsApply = True Then
+                ' Thickness takes left, top, right, bottom in that order.
+                Me.Margin = New Thickness(CDec(temp.txt_Left.Text), CDec(temp.txt_Top.Text), CDec(temp.txt_Right.Text), CDec(temp.txt_Bottom.Text))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        End Try
     End Sub
 
     Private Sub SetAlign_Click(sender As Object, e As RoutedEventArgs)

@@ -555,12 +555,16 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Thickness takes left, top, right, bottom in that order, which differs from the
-                ' order the boxes are filled above. The text is converted to Double implicitly, so
-                ' non-numeric text throws.
-                myActivePlot.Plot_Header.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Thickness takes left, top, right, bottom in that order, which differs from the
+                    ' order the boxes are filled above. The text is converted to Double implicitly, so
+                    ' non-numeric text throws.
+                    myActivePlot.Plot_Header.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 
@@ -575,11 +579,15 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Same order and conversion as the header margin: left, top, right, bottom, and
-                ' non-numeric text throws.
-                myActivePlot.Plot_Footer.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Same order and conversion as the header margin: left, top, right, bottom, and
+                    ' non-numeric text throws.
+                    myActivePlot.Plot_Footer.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 
@@ -594,11 +602,15 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Same order and conversion as the header margin: left, top, right, bottom, and
-                ' non-numeric text throws.
-                myActivePlot.Plot_Body.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Same order and conversion as the header margin: left, top, right, bottom, and
+                    ' non-numeric text throws.
+                    myActivePlot.Plot_Body.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 

@@ -211,10 +211,14 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Thickness takes left, top, right, bottom; non-numeric text throws.
-                myActive2DPlot.Plot_Header.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Thickness takes left, top, right, bottom; non-numeric text throws.
+                    myActive2DPlot.Plot_Header.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 
@@ -306,10 +310,14 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Thickness takes left, top, right, bottom; non-numeric text throws.
-                myActive2DPlot.Plot_Footer.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Thickness takes left, top, right, bottom; non-numeric text throws.
+                    myActive2DPlot.Plot_Footer.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 
@@ -401,10 +409,14 @@ Partial Public Class MainWindow
 
             win_setMargin.ShowDialog()
 
-            If win_setMargin.IsApply Then
-                ' Thickness takes left, top, right, bottom; non-numeric text throws.
-                myActive2DPlot.Plot_Body.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
-            End If
+            Try
+                If win_setMargin.IsApply Then
+                    ' Thickness takes left, top, right, bottom; non-numeric text throws.
+                    myActive2DPlot.Plot_Body.Margin = New Thickness(win_setMargin.txt_Left.Text, win_setMargin.txt_Top.Text, win_setMargin.txt_Right.Text, win_setMargin.txt_Bottom.Text)
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            End Try
         End If
     End Sub
 

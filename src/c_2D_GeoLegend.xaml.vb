@@ -188,9 +188,13 @@ Public Class c_2D_GeoLegend
         f.txt_Right.Text = Me.Margin.Right
         f.txt_Top.Text = Me.Margin.Top
         f.ShowDialog()
-        If f.IsApply Then
-            Me.Margin = New Thickness(CDec(f.txt_Left.Text), CDec(f.txt_Top.Text), CDec(f.txt_Right.Text), CDec(f.txt_Bottom.Text))
-        End If
+        Try
+            If f.IsApply Then
+                Me.Margin = New Thickness(CDec(f.txt_Left.Text), CDec(f.txt_Top.Text), CDec(f.txt_Right.Text), CDec(f.txt_Bottom.Text))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        End Try
     End Sub
 
     Private Sub BorderWidth_Click(sender As Object, e As RoutedEventArgs)
