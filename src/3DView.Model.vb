@@ -1,7 +1,7 @@
 Imports System.Windows.Media.Media3D
 Imports HelixToolkit.Wpf
 
-Partial Public Class b
+Partial Public Class _3DView
 
 #Region "3D Model"
     ''' <summary>

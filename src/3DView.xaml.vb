@@ -5,7 +5,7 @@ Imports HelixToolkit.Wpf
 Imports System.Windows.Media.Media3D
 
 
-Partial Public Class b
+Partial Public Class _3DView
     Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
 
     Private Sub RibbonButton1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles RibbonButton1.Click

@@ -4,7 +4,7 @@ Imports System.Windows
 Imports System.Windows.Media
 Imports Microsoft.Windows.Controls.Ribbon
 
-Partial Public Class b
+Partial Public Class _3DView
     Inherits RibbonWindow
 
 #Region "3D View"

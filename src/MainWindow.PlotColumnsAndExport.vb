@@ -144,7 +144,7 @@ Partial Public Class MainWindow
     Private Sub rb_3DView_Click(sender As Object, e As RoutedEventArgs)
         ' Each click opens a new, separate 3D window. It needs no active plot and is not tied to
         ' the current one.
-        Dim Activ_3DPlot = New b()
+        Dim Activ_3DPlot = New _3DView()
         Activ_3DPlot.Show()
     End Sub
 #End Region

@@ -9,7 +9,7 @@ Imports System.Windows.Media.Media3D
 Imports Microsoft.Windows.Controls.Ribbon
 Imports myDataClass
 
-Partial Public Class b
+Partial Public Class _3DView
     Inherits RibbonWindow
 
 #Region "Ribbon Button Events 3D_MaPToXaML"

@@ -113,7 +113,7 @@ Namespace My
             Public m__3DPolygon_List As _3DPolygon_List
             Public m__3DProfiles_Item As _3DProfiles_Item
             Public m__3DProfiles_List As _3DProfiles_List
-            Public m__3DView As b
+            Public m__3DView As _3DView
             Public m__3DWells_Item As _3DWells_Item
             Public m__3DWells_List As _3DWells_List
             Public m_About As About
@@ -496,15 +496,15 @@ Namespace My
             ''' code.
             ''' </summary>
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
-            Public Property _3DView() As b
+            Public Property _3DView() As _3DView
                 Get
-                    Me.m__3DView = Create__Instance__(Of b)(Me.m__3DView)
+                    Me.m__3DView = Create__Instance__(Of _3DView)(Me.m__3DView)
                     Return Me.m__3DView
                 End Get
-                Set(ByVal value As b)
+                Set(ByVal value As _3DView)
                     If value Is Me.m__3DView Then Return
                     If value IsNot Nothing Then Throw New ArgumentException("Property can only be set to Nothing")
-                    Me.Dispose__Instance__(Of b)(Me.m__3DView)
+                    Me.Dispose__Instance__(Of _3DView)(Me.m__3DView)
                 End Set
             End Property
 
