@@ -513,7 +513,7 @@ Partial Public Class _3DView
                             End If
                         Next
                     Next
-                    HatchImages(key) = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(bmp.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                    HatchImages(key) = ToBitmapSource(bmp)
                 End If
             Catch ex As Exception
                 ' A pattern that cannot be read leaves the layer in its background colour.

@@ -20,9 +20,6 @@ Public Class c_2D_Section
     ''' expected to share a well.
     ''' </summary>
     Public SelectedSection As New List(Of GeoSection)
-
-    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
-    End Function
     ''' <summary>
     ''' Data sets chosen in the Wells Data dialog. Each is drawn only where its WellID matches a
     ''' well in the chain.
@@ -288,11 +285,7 @@ Public Class c_2D_Section
 
                         ' The GDI+ bitmap is converted to a WPF BitmapSource through an HBITMAP,
                         ' because WPF cannot use System.Drawing images directly.
-                        Dim hBitmap As IntPtr = img.GetHbitmap
-                        Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = _
-                    Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, _
-                        Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
-                        DeleteObject(hBitmap)
+                        Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = ToBitmapSource(img)
                         img.Dispose()
                         strm.Dispose()
 
@@ -411,10 +404,7 @@ Public Class c_2D_Section
                                             End If
                                         Next
                                     Next
-                                    Dim hBitmap As IntPtr = img.GetHbitmap
-                                    Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, _
-                                        Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions)
-                                    DeleteObject(hBitmap)
+                                    Dim bitmapsource As System.Windows.Media.Imaging.BitmapSource = ToBitmapSource(img)
                                     img.Dispose()
 
 

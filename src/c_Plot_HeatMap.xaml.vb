@@ -7,10 +7,6 @@ Public Class c_Plot_HeatMap
     Public Plot_Margin_Top As Decimal = 5
     Public Plot_Margin_Left As Decimal = 30
 
-    <System.Runtime.InteropServices.DllImport("gdi32.dll")>
-    Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
-    End Function
-
     ''' <summary>
     ''' Runs on load, on menu click and on every canvas resize. Does nothing while Map or its image
     ''' is Nothing, so the previous image stays shown.
@@ -25,12 +21,10 @@ Public Class c_Plot_HeatMap
                 stream.Write(buffer, 0, buffer.Length)
 
                 Dim Map_GrayScale_Stretch As System.Drawing.Bitmap = CType(System.Drawing.Image.FromStream(stream, True), System.Drawing.Bitmap)
-                Dim hBmp As IntPtr = Map_GrayScale_Stretch.GetHbitmap
                 Dim bmpSrc As BitmapSource
                 Try
-                    bmpSrc = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBmp, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                    bmpSrc = ToBitmapSource(Map_GrayScale_Stretch)
                 Finally
-                    DeleteObject(hBmp)
                     Map_GrayScale_Stretch.Dispose()
                     stream.Dispose()
                 End Try

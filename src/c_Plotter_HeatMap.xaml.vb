@@ -35,8 +35,6 @@ Public Class c_Plotter_HeatMap
     Public IsVisibleAltitudeAxis As Boolean = False
     Public AltitudeStart As Decimal = 0
 
-    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
-
 
     Private Sub c_Plotter_HeatMap_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         ' Removing the inner grid margin lets the canvas and image use the full area.
@@ -156,13 +154,10 @@ Public Class c_Plotter_HeatMap
                 ' GDI+ needs the stream to stay open while the bitmap is in use, so ms is closed
                 ' only after the bitmap has been copied.
                 Dim bmap1 As System.Drawing.Bitmap = System.Drawing.Image.FromStream(ms, True)
-                Dim hBitmap As IntPtr = bmap1.GetHbitmap
 
                 ' This copies the GDI bitmap into a WPF BitmapSource that an Image control can
                 ' show.
-                Dim myBitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, Int32Rect.Empty,
-                                                                                              BitmapSizeOptions.FromEmptyOptions())
-                DeleteObject(hBitmap)
+                Dim myBitmapSource = ToBitmapSource(bmap1)
                 bmap1.Dispose()
                 ms.Dispose()
 

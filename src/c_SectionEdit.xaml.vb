@@ -55,9 +55,6 @@ Public Class c_SectionEdit
     Dim WellBottom As Decimal
     Dim WellFrom As Well_Item
     Dim WellTo As Well_Item
-
-    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
-    End Function
     '--------------------------------------------------------
 
     Private Sub c_SectionEdit_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
@@ -253,9 +250,7 @@ Public Class c_SectionEdit
                                 Next
                             Next
 
-                            Dim hFill As IntPtr = FillImageNew.GetHbitmap()
-                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hFill, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
-                            DeleteObject(hFill)
+                            Dim TmpSource As BitmapSource = ToBitmapSource(FillImageNew)
                             FillImageNew.Dispose()
                             Dim imageBrush As New ImageBrush
                             imageBrush.ImageSource = TmpSource
@@ -345,9 +340,7 @@ Public Class c_SectionEdit
                                 Next
                             Next
 
-                            Dim hFill As IntPtr = FillImageNew.GetHbitmap()
-                            Dim TmpSource As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hFill, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
-                            DeleteObject(hFill)
+                            Dim TmpSource As BitmapSource = ToBitmapSource(FillImageNew)
                             FillImageNew.Dispose()
                             Dim imageBrush As New ImageBrush
                             imageBrush.ImageSource = TmpSource
@@ -445,9 +438,7 @@ Public Class c_SectionEdit
                 ms.Write(bytes, 0, bytes.Length)
                 Dim MemData As System.Drawing.Bitmap = System.Drawing.Image.FromStream(ms, True)
 
-                Dim hHeat As IntPtr = MemData.GetHbitmap
-                Dim bitSrc As BitmapSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hHeat, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
-                DeleteObject(hHeat)
+                Dim bitSrc As BitmapSource = ToBitmapSource(MemData)
                 MemData.Dispose()
                 ms.Dispose()
                 Img_HeatMap.Source = bitSrc

@@ -8,9 +8,6 @@ Imports System.Windows.Media.Imaging
 Public Class c_SourceData_GeologyHatch
     Public Geology As myDataClass.GeologicalScheme_Item
 
-    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
-    End Function
-
     ''' <summary>
     ''' Geology must be set before the control loads, or RedrawHatch must be called again
     ''' afterwards.
@@ -54,11 +51,7 @@ Public Class c_SourceData_GeologyHatch
                         Next
                     Next
 
-                    Dim hBitmap As IntPtr = bmp.GetHbitmap()
-                    Dim bm As Media.Imaging.BitmapSource = Interop.Imaging.CreateBitmapSourceFromHBitmap( _
-                            hBitmap, IntPtr.Zero, Int32Rect.Empty, _
-                            BitmapSizeOptions.FromEmptyOptions)
-                    DeleteObject(hBitmap)
+                    Dim bm As Media.Imaging.BitmapSource = ToBitmapSource(bmp)
                     bmp.Dispose()
 
                     g_Image.ImageSource = bm
