@@ -347,10 +347,10 @@ Public Class c_Plotter_NumericPlot
         Try
 
             Dim result As Decimal = CDec(Me.Margin.Left)
-            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left)), result)
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", CStr(Me.Margin.Left)), result) Then Exit Sub
             ' Negative values and the current value are ignored. An accepted value becomes a
             ' uniform margin on all four sides.
-            If parsed And result >= 0 And result <> Me.Margin.Left Then
+            If result >= 0 And result <> Me.Margin.Left Then
                 Me.Margin = New Windows.Thickness(result)
 
                 If Not IsNothing(Me.AttachedLegend) Then
@@ -425,8 +425,8 @@ Public Class c_Plotter_NumericPlot
             ' IntervalLength is the target on-screen spacing between major ticks, not a depth
             ' step. Larger values give fewer depth labels.
             Dim result As Decimal = CDec(MyPlot.ChartAxisDepth.IntervalLength)
-            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(MyPlot.ChartAxisDepth.IntervalLength)), result)
-            If parsed And result >= 0 And result <> MyPlot.ChartAxisDepth.IntervalLength Then
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", CStr(MyPlot.ChartAxisDepth.IntervalLength)), result) Then Exit Sub
+            If result >= 0 And result <> MyPlot.ChartAxisDepth.IntervalLength Then
                 MyPlot.ChartAxisDepth.IntervalLength = result
                 Me.RedrawScheme()
             End If
@@ -480,10 +480,10 @@ Public Class c_Plotter_NumericPlot
         Try
 
             Dim result As Decimal = CDec(Me.ActualWidth)
-            Dim parsed As Boolean = Decimal.TryParse(InputBox("Type the width value.", "Width", CStr(Me.ActualWidth)), result)
+            If Not Decimal.TryParse(InputBox("Type the width value.", "Width", CStr(Me.ActualWidth)), result) Then Exit Sub
             ' The comparison uses the rendered width, so entering the current ActualWidth changes
             ' nothing.
-            If parsed And result >= 0 And result <> Me.ActualWidth Then
+            If result >= 0 And result <> Me.ActualWidth Then
                 Me.Width = result
 
                 If Not IsNothing(Me.AttachedLegend) Then

@@ -236,7 +236,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub SchemeMargin_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = Me.Margin.Left
-            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), value) Then value = Me.Margin.Left
+            If Not Decimal.TryParse(InputBox("Type margin value.", "Margin", Me.Margin.Left), value) Then Exit Sub
             If value >= 0 And value <> Me.Margin.Left Then
                 ' The same margin is applied to all four sides of the panel. The legend copies it
                 ' except for the bottom.
@@ -255,7 +255,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub BorderWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = PlotBorderThickness
-            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), value) Then value = PlotBorderThickness
+            If Not Decimal.TryParse(InputBox("Type border width value.", "Border Width", PlotBorderThickness), value) Then Exit Sub
             If value >= 0 And value <> PlotBorderThickness Then
                 ' The thickness is stored as an Integer, so a decimal entry is rounded to even,
                 ' e.g. 2.5 becomes 2 and 3.5 becomes 4.
@@ -291,7 +291,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub DepthAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = myDepthAxis.IntervalLength
-            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), value) Then value = myDepthAxis.IntervalLength
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myDepthAxis.IntervalLength), value) Then Exit Sub
             If value >= 0 And value <> myDepthAxis.IntervalLength Then
                 myDepthAxis.IntervalLength = value
                 RedrawScheme()
@@ -303,7 +303,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub DepttAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = DepthAxisWidth
-            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), value) Then value = DepthAxisWidth
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", DepthAxisWidth), value) Then Exit Sub
             If value >= 0 And value <> DepthAxisWidth Then
                 DepthAxisWidth = value
                 RedrawScheme()
@@ -316,7 +316,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub AltitudeAxis_SetInterval_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = myAltAxis.IntervalLength
-            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), value) Then value = myAltAxis.IntervalLength
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", myAltAxis.IntervalLength), value) Then Exit Sub
             If value >= 0 And value <> myAltAxis.IntervalLength Then
                 myAltAxis.IntervalLength = value
                 RedrawScheme()
@@ -328,7 +328,7 @@ Partial Public Class c_Plotter_TimeSeries
     Private Sub AltitudeAxis_SetWidth_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim value As Decimal = AltitudeAxisWidth
-            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), value) Then value = AltitudeAxisWidth
+            If Not Decimal.TryParse(InputBox("Type values inverval.", "Border Width", AltitudeAxisWidth), value) Then Exit Sub
             If value >= 0 And value <> AltitudeAxisWidth Then
                 AltitudeAxisWidth = value
                 RedrawScheme()
