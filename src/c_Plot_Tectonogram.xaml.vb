@@ -282,7 +282,9 @@ Public Class c_Plot_Tectonogram
                     Dim V1, V2, V3, V4 As New Point
                     ' Each angle is raised to the upper edge of its 10° bin, and the wedge spans
                     ' iAngle-10 to iAngle. The first matching ElseIf wins, so an exact multiple of
-                    ' ten such as 20 stays 20 and draws 10–20, and 0 becomes 10.
+                    ' ten such as 20 stays 20 and draws 10–20, and 0 becomes 10. Between 180 and
+                    ' 270 the angle is lowered to the lower edge instead, because that quarter
+                    ' draws iAngle to iAngle+10, so 190 becomes 180 and draws 180–190.
                     If iAngle >= 0 And iAngle <= 90 Then
                         If iAngle >= 0 And iAngle <= 10 Then
                             iAngle = 10
@@ -393,11 +395,11 @@ Public Class c_Plot_Tectonogram
                         Canvas.SetTop(ResultPath, iWidth - iY_Nova)
                     ElseIf iAngle >= 180 And iAngle <= 270 Then
                         If iAngle >= 180 And iAngle <= 190 Then
-                            iAngle = 190
+                            iAngle = 180
                         ElseIf iAngle >= 190 And iAngle <= 200 Then
-                            iAngle = 200
+                            iAngle = 190
                         ElseIf iAngle >= 200 And iAngle <= 210 Then
-                            iAngle = 210
+                            iAngle = 200
                         ElseIf iAngle >= 210 And iAngle <= 220 Then
                             iAngle = 210
                         ElseIf iAngle >= 220 And iAngle <= 230 Then
@@ -434,7 +436,7 @@ Public Class c_Plot_Tectonogram
                         PathFigure.Segments.Add(LineSegment3)
                         Dim LineSegment4 As New LineSegment() With {.Point = New Point(V4.X, V4.Y)}
                         PathFigure.Segments.Add(LineSegment4)
-                        Dim ResultPath As New Path() With {.Stretch = Stretch.Fill, .StrokeLineJoin = PenLineJoin.Round, .Stroke = New SolidColorBrush(Plot_PointForeColor), .StrokeThickness = 1, .Fill = New SolidColorBrush(Plot_PointBackColor), .Data = PathGeometry, .Name = "a" & iAngle - 10 & "m" & iMagnitude, .ToolTip = "Angle (" & iAngle - 10 & "° To " & iAngle & "°)" & vbNewLine & "Magnitude (" & iMagnitude & "° To " & iMagnitude + 10 & "°)"}
+                        Dim ResultPath As New Path() With {.Stretch = Stretch.Fill, .StrokeLineJoin = PenLineJoin.Round, .Stroke = New SolidColorBrush(Plot_PointForeColor), .StrokeThickness = 1, .Fill = New SolidColorBrush(Plot_PointBackColor), .Data = PathGeometry, .Name = "a" & iAngle & "m" & iMagnitude, .ToolTip = "Angle (" & iAngle & "° To " & iAngle + 10 & "°)" & vbNewLine & "Magnitude (" & iMagnitude & "° To " & iMagnitude + 10 & "°)"}
                         Diagram_Area.Children.Add(ResultPath)
 
 
