@@ -797,7 +797,7 @@ Public Class c_Plot_Tectonogram
             Dim StStart As Decimal = Min
             Dim StR As Integer = myColors.Count - 1
             For i As Integer = 0 To myColors.Count - 1
-                myPositions.Add(StStart + ((StEnd - StStart) / StR) * i)
+                myPositions.Add(StStart + (StEnd - StStart) * i / StR)
             Next
 
             Dim myVal As Decimal = Value
