@@ -1350,7 +1350,7 @@ Public Class c_2D_Section
                         CPlot.IsVisibleDepthAxis = False
                         CPlot.PlotMaxDepth = WellDepth
 
-                        RedrawScheme()
+                        CPlot.RedrawScheme()
 
                         WellObject.Add(CPlot)
 
