@@ -258,12 +258,11 @@ Public Class WellsMap
         Dim tmpMaxLon As Decimal
         For i As Integer = 0 To Wells.Count - 1
             If Wells(i).IsVisible Then
-                ' Only wells with both coordinates above zero are plotted and counted in the
-                ' extent, so zero serves as "no position". Wells south of the equator or west of
-                ' Greenwich are never shown.
-                If Wells(i).Lat > 0 And Wells(i).Lon > 0 Then
+                ' Only wells with both coordinates other than zero are plotted and counted in the
+                ' extent, so zero serves as "no position".
+                If Wells(i).Lat <> 0 And Wells(i).Lon <> 0 Then
                     ' Zero also marks a min or max as not yet set. This only works because the
-                    ' check above lets no zero or negative value through. Example: wells at
+                    ' check above lets no zero value through. Example: wells at
                     ' latitude 50.1 and 49.8 give tmpMinLat 49.8 and tmpMaxLat 50.1.
                     If tmpMinLat = 0 Then
                         tmpMinLat = Wells(i).Lat

@@ -272,13 +272,12 @@ Public Class Win_Plotter_MapProperties
         Try
             Dim _allWells As New List(Of myDataClass.Well_Item)
 
-            ' Only wells with both Lat and Lon strictly above zero are listed. Wells stored with 0
-            ' and wells with negative latitude or longitude never appear in the combo box or on
-            ' the map.
+            ' Only wells with both Lat and Lon other than zero are listed. Wells stored with 0 never
+            ' appear in the combo box or on the map.
             For i As Integer = 0 To My.Application.WellsList.Count - 1
 
                 'Len Vrty ziskaju prvu suradnicu
-                If My.Application.WellsList(i).Lat > 0 And My.Application.WellsList(i).Lon > 0 Then
+                If My.Application.WellsList(i).Lat <> 0 And My.Application.WellsList(i).Lon <> 0 Then
                     _allWells.Add(My.Application.WellsList(i))
                 End If
 
