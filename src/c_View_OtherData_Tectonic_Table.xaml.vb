@@ -27,6 +27,7 @@ Public Class c_View_OtherData_Tectonic_Table
             Next
             ' The same filtered list feeds both the table and the tectonogram.
             Me.myList.ItemsSource = myList
+            Me.myTectonogram.DataList.Clear()
             Me.myTectonogram.DataList.AddRange(myList)
             ' Plots only after the records have been added to DataList.
             Me.myTectonogram.PlotTectonogram()
